@@ -274,10 +274,10 @@ Public Class frmDG
 
 
   Private Function StringImage(ByVal ImgStr As String) As System.Drawing.Image
-    Dim theCharSet As System.Text.Encoding = Encoding.Default
+    Dim theCharSet As System.Text.Encoding = Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage)
     ' This array is replaced by GetBytes on the next line.
     Dim bytesImage(ImgStr.Length - 1) As Byte
-    ' Relies on Encoding.Default turning each Chr value back into the same single byte.
+    ' Relies on the ANSI code page that Chr uses turning each Chr value back into the same single byte.
     bytesImage = theCharSet.GetBytes(ImgStr.ToCharArray)
     ' The stream is left open because Image.FromStream needs it for the life of the image.
     Dim myImage As Image = System.Drawing.Image.FromStream(New System.IO.MemoryStream(bytesImage))
