@@ -38,9 +38,7 @@ Public Class AboutDialog
 
     Public Sub ShowAbout()
         gobjDataColl.bolAboutScreen = True
-        ' This makes the intro page offer only Continue. The shared status stays "Registered"
-        ' afterwards.
-        gobjDataColl.strIsRegistered = "Registered"
+        gobjDataColl.strIsRegistered = New PublicMethods().CheckRegistration()
         Dim frm As New frmWizard
         frm.ShowPage(1)
         frm.ShowDialog()

@@ -313,7 +313,7 @@ Partial Friend Class frmWizard
             gobjDataColl.txtRegBox = ""
 
             If gobjDataColl.cboRegisterBy = "Web (Recommended)" Then
-                Dim strCheckConnectionToServer As String = "216.239.33.101" 'Ipadress of www.google.com
+                Dim strCheckConnectionToServer As String = My.Settings.ConnectionCheckAddress 'the address the reachability probe looks up
                 Dim MyfrmWorking As New FormWorking
 
                 ' Refresh paints the working form before the blocking lookup starts.
