@@ -44,6 +44,96 @@ namespace MailMergePRO
 			base.Dispose( disposing );
 		}
 
+		#region Windows Form Designer generated code
+		/// <summary>
+		/// Required method for Designer support - do not modify
+		/// the contents of this method with the code editor.
+		/// </summary>
+		private void InitializeComponent()
+		{
+			this.pictureBox2 = new System.Windows.Forms.PictureBox();
+			this.picBackGround = new System.Windows.Forms.PictureBox();
+			this.lblTitle = new System.Windows.Forms.Label();
+			this.picLogo = new System.Windows.Forms.PictureBox();
+			this.lblDesc = new System.Windows.Forms.Label();
+			this.SuspendLayout();
+			// 
+			// pictureBox2
+			// 
+			this.pictureBox2.Anchor = ((System.Windows.Forms.AnchorStyles)(((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Bottom) | System.Windows.Forms.AnchorStyles.Left)));
+			this.pictureBox2.BackColor = System.Drawing.SystemColors.ActiveCaptionText;
+			this.pictureBox2.Location = new System.Drawing.Point(0, 70);
+			this.pictureBox2.Name = "pictureBox2";
+			this.pictureBox2.Size = new System.Drawing.Size(160, 381);
+			this.pictureBox2.TabIndex = 0;
+			this.pictureBox2.TabStop = false;
+			// 
+			// picBackGround
+			// 
+			this.picBackGround.Anchor = ((System.Windows.Forms.AnchorStyles)(((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left) | System.Windows.Forms.AnchorStyles.Right)));
+			this.picBackGround.BackColor = System.Drawing.SystemColors.ActiveCaptionText;
+			this.picBackGround.Location = new System.Drawing.Point(0, 0);
+			this.picBackGround.Name = "picBackGround";
+			this.picBackGround.Size = new System.Drawing.Size(686, 70);
+			this.picBackGround.TabIndex = 1;
+			this.picBackGround.TabStop = false;
+			// 
+			// lblTitle
+			// 
+			this.lblTitle.BackColor = System.Drawing.SystemColors.ActiveCaptionText;
+			this.lblTitle.Font = new System.Drawing.Font("Microsoft Sans Serif", 14F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.lblTitle.Location = new System.Drawing.Point(16, 8);
+			this.lblTitle.Name = "lblTitle";
+			this.lblTitle.Size = new System.Drawing.Size(560, 24);
+			this.lblTitle.TabIndex = 2;
+			// 
+			// picLogo
+			// 
+			this.picLogo.Anchor = ((System.Windows.Forms.AnchorStyles)((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Right)));
+			this.picLogo.BackColor = System.Drawing.SystemColors.ActiveCaptionText;
+			this.picLogo.Location = new System.Drawing.Point(614, 8);
+			this.picLogo.Name = "picLogo";
+			this.picLogo.Size = new System.Drawing.Size(56, 56);
+			this.picLogo.TabIndex = 3;
+			this.picLogo.TabStop = false;
+			// 
+			// lblDesc
+			// 
+			this.lblDesc.BackColor = System.Drawing.SystemColors.ActiveCaptionText;
+			this.lblDesc.Location = new System.Drawing.Point(32, 40);
+			this.lblDesc.Name = "lblDesc";
+			this.lblDesc.Size = new System.Drawing.Size(560, 24);
+			this.lblDesc.TabIndex = 4;
+			// 
+			// BaseWizardForm
+			// 
+			this.AutoScaleBaseSize = new System.Drawing.Size(5, 13);
+			this.ClientSize = new System.Drawing.Size(686, 451);
+			this.ControlBox = false;
+			this.Controls.AddRange(new System.Windows.Forms.Control[] {
+																		  this.lblDesc,
+																		  this.picLogo,
+																		  this.lblTitle,
+																		  this.picBackGround,
+																		  this.pictureBox2});
+			this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.None;
+			this.Name = "BaseWizardForm";
+			this.ShowInTaskbar = false;
+			this.StartPosition = System.Windows.Forms.FormStartPosition.Manual;
+			this.ResumeLayout(false);
+
+		}
+		#endregion
+
+		// Under Mono a page shown as an MDI child is activated without an Enter event, and the
+		// pages load their settings on Enter; Windows raises it itself.
+		protected override void OnActivated(System.EventArgs e)
+		{
+			base.OnActivated(e);
+			if (System.Type.GetType("Mono.Runtime") != null)
+				OnEnter(e);
+		}
+
 		//Event called when about to hide form
 		public virtual bool AboutToHide(bool GoingNext)
 		{

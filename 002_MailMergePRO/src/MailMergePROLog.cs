@@ -175,6 +175,9 @@ namespace MailMergePRO
 			catch
 			{
 				//If this produces an error, then no errors exist
+				// The empty set is still bound: under Mono a grid with no data source throws when it
+				// loses the focus.
+				dgdErrorLog.DataSource = myDataSet;
 				System.Windows.Forms.MessageBox.Show("There are no errors in the log", "CYVETO Email Merge PRO!", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Information);
 				result = false;
 			}

@@ -9,7 +9,6 @@ namespace MailMergePRO
     using System.Data.OleDb;
     using System.Data.SqlClient;
     using System.Text.RegularExpressions;
-    using Temp.Win.DatabaseFiller;
     using System.Windows.Forms;
     using System.Web.Mail;
     using Microsoft.Win32;

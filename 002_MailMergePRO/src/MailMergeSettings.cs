@@ -113,7 +113,7 @@ namespace MailMergePRO
             // btnCancel
             // 
             this.btnCancel.Anchor = ((System.Windows.Forms.AnchorStyles) ((System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Right)));
-            this.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel;
+            this.btnCancel.DialogResult = System.Windows.Forms.DialogResult.OK;
             this.btnCancel.Location = new System.Drawing.Point(392, 376);
             this.btnCancel.Name = "btnCancel";
             this.btnCancel.TabIndex = 75;

@@ -131,7 +131,7 @@ namespace MailMergePRO
             this.btnOpen.ForeColor = System.Drawing.SystemColors.ControlText;
             this.btnOpen.Location = new System.Drawing.Point(576, 312);
             this.btnOpen.Name = "btnOpen";
-            this.btnOpen.Size = new System.Drawing.Size(56, 20);
+            this.btnOpen.Size = new System.Drawing.Size(56, 22);
             this.btnOpen.TabIndex = 57;
             this.btnOpen.Text = "Select";
             this.btnOpen.Visible = false;

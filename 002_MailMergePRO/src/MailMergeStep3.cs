@@ -157,7 +157,7 @@ namespace MailMergePRO
          this.btnAttachFile.ForeColor = System.Drawing.SystemColors.ControlText;
          this.btnAttachFile.Location = new System.Drawing.Point(544, 152);
          this.btnAttachFile.Name = "btnAttachFile";
-         this.btnAttachFile.Size = new System.Drawing.Size(70, 20);
+         this.btnAttachFile.Size = new System.Drawing.Size(70, 22);
          this.btnAttachFile.TabIndex = 13;
          this.btnAttachFile.Text = "Browse";
          this.btnAttachFile.Click += new System.EventHandler(this.btnAttachFile_Click);
@@ -212,7 +212,7 @@ namespace MailMergePRO
          this.btnFromMore.ForeColor = System.Drawing.SystemColors.ControlText;
          this.btnFromMore.Location = new System.Drawing.Point(544, 88);
          this.btnFromMore.Name = "btnFromMore";
-         this.btnFromMore.Size = new System.Drawing.Size(70, 20);
+         this.btnFromMore.Size = new System.Drawing.Size(70, 22);
          this.btnFromMore.TabIndex = 12;
          this.btnFromMore.Text = "More...";
          this.btnFromMore.Click += new System.EventHandler(this.btnFromMore_Click);
@@ -222,7 +222,7 @@ namespace MailMergePRO
          this.btnCheck.ForeColor = System.Drawing.SystemColors.ControlText;
          this.btnCheck.Location = new System.Drawing.Point(544, 216);
          this.btnCheck.Name = "btnCheck";
-         this.btnCheck.Size = new System.Drawing.Size(70, 20);
+         this.btnCheck.Size = new System.Drawing.Size(70, 22);
          this.btnCheck.TabIndex = 14;
          this.btnCheck.Text = "Check";
          this.btnCheck.Click += new System.EventHandler(this.btnCheck_Click);
@@ -333,7 +333,7 @@ namespace MailMergePRO
          this.btnRepliesSentMore.ForeColor = System.Drawing.SystemColors.ControlText;
          this.btnRepliesSentMore.Location = new System.Drawing.Point(544, 120);
          this.btnRepliesSentMore.Name = "btnRepliesSentMore";
-         this.btnRepliesSentMore.Size = new System.Drawing.Size(70, 20);
+         this.btnRepliesSentMore.Size = new System.Drawing.Size(70, 22);
          this.btnRepliesSentMore.TabIndex = 106;
          this.btnRepliesSentMore.Text = "More...";
          this.btnRepliesSentMore.Visible = false;

@@ -377,6 +377,20 @@ namespace MailMergePRO
             }
         }
 
+        // Picks an Access database file and builds its connection string, in the same form that
+        // Load builds for the sample database, then lists its tables.
+        private void btnOpen_Click(object sender, System.EventArgs e)
+        {
+            OpenFileDialog dlgDatabase = new OpenFileDialog();
+            dlgDatabase.Filter = "Access databases (*.mdb)|*.mdb|All files (*.*)|*.*";
+            if (dlgDatabase.ShowDialog() != DialogResult.OK)
+                return;
+
+            txtConnectionString.Text = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + dlgDatabase.FileName + ";Persist Security Info=False";
+            this.getTableListOledb();
+            clsMailMergeFunctions.blSQLDB = false;
+        }
+
         private void btnBack_Click(object sender, System.EventArgs e)
         {
 

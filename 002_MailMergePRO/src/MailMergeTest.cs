@@ -69,6 +69,140 @@ namespace MailMergePRO
 			base.Dispose( disposing );
 		}
 
+		#region Windows Form Designer generated code
+		/// <summary>
+		/// Required method for Designer support - do not modify
+		/// the contents of this method with the code editor.
+		/// </summary>
+		private void InitializeComponent()
+		{
+			this.picBackGround = new System.Windows.Forms.PictureBox();
+			this.lblDescription = new System.Windows.Forms.Label();
+			this.lblTitle = new System.Windows.Forms.Label();
+			this.label26 = new System.Windows.Forms.Label();
+			this.txtEmailAddress = new System.Windows.Forms.TextBox();
+			this.btnSend = new System.Windows.Forms.Button();
+			this.label2 = new System.Windows.Forms.Label();
+			this.label1 = new System.Windows.Forms.Label();
+			this.pictureBox1 = new System.Windows.Forms.PictureBox();
+			this.btnCancel = new System.Windows.Forms.Button();
+			this.SuspendLayout();
+			// 
+			// picBackGround
+			// 
+			this.picBackGround.Anchor = ((System.Windows.Forms.AnchorStyles)(((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left) | System.Windows.Forms.AnchorStyles.Right)));
+			this.picBackGround.BackColor = System.Drawing.SystemColors.ActiveCaptionText;
+			this.picBackGround.Location = new System.Drawing.Point(0, 0);
+			this.picBackGround.Name = "picBackGround";
+			this.picBackGround.Size = new System.Drawing.Size(424, 56);
+			this.picBackGround.TabIndex = 77;
+			this.picBackGround.TabStop = false;
+			// 
+			// lblTitle
+			// 
+			this.lblTitle.BackColor = System.Drawing.SystemColors.ActiveCaptionText;
+			this.lblTitle.Font = new System.Drawing.Font("Microsoft Sans Serif", 14F, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, ((System.Byte)(0)));
+			this.lblTitle.Location = new System.Drawing.Point(8, 8);
+			this.lblTitle.Name = "lblTitle";
+			this.lblTitle.Size = new System.Drawing.Size(368, 24);
+			this.lblTitle.TabIndex = 78;
+			this.lblTitle.Text = "Send Test Email";
+			// 
+			// lblDescription
+			// 
+			this.lblDescription.BackColor = System.Drawing.SystemColors.ActiveCaptionText;
+			this.lblDescription.Location = new System.Drawing.Point(24, 34);
+			this.lblDescription.Name = "lblDescription";
+			this.lblDescription.Size = new System.Drawing.Size(368, 16);
+			this.lblDescription.TabIndex = 79;
+			this.lblDescription.Text = "Send the newsletter to one address before the bulk send.";
+			// 
+			// pictureBox1
+			// 
+			this.pictureBox1.BorderStyle = System.Windows.Forms.BorderStyle.Fixed3D;
+			this.pictureBox1.Location = new System.Drawing.Point(0, 56);
+			this.pictureBox1.Name = "pictureBox1";
+			this.pictureBox1.Size = new System.Drawing.Size(424, 2);
+			this.pictureBox1.TabIndex = 80;
+			this.pictureBox1.TabStop = false;
+			// 
+			// label1
+			// 
+			this.label1.Location = new System.Drawing.Point(24, 72);
+			this.label1.Name = "label1";
+			this.label1.Size = new System.Drawing.Size(376, 16);
+			this.label1.TabIndex = 81;
+			this.label1.Text = "The sender, subject, format, attachments and newsletter";
+			// 
+			// label2
+			// 
+			this.label2.Location = new System.Drawing.Point(24, 88);
+			this.label2.Name = "label2";
+			this.label2.Size = new System.Drawing.Size(376, 16);
+			this.label2.TabIndex = 82;
+			this.label2.Text = "are those saved in the wizard.";
+			// 
+			// label26
+			// 
+			this.label26.Location = new System.Drawing.Point(24, 120);
+			this.label26.Name = "label26";
+			this.label26.Size = new System.Drawing.Size(88, 16);
+			this.label26.TabIndex = 83;
+			this.label26.Text = "Send test to:";
+			// 
+			// txtEmailAddress
+			// 
+			this.txtEmailAddress.Location = new System.Drawing.Point(112, 118);
+			this.txtEmailAddress.Name = "txtEmailAddress";
+			this.txtEmailAddress.Size = new System.Drawing.Size(288, 20);
+			this.txtEmailAddress.TabIndex = 0;
+			this.txtEmailAddress.Text = "";
+			// 
+			// btnSend
+			// 
+			this.btnSend.Location = new System.Drawing.Point(240, 160);
+			this.btnSend.Name = "btnSend";
+			this.btnSend.TabIndex = 1;
+			this.btnSend.Text = "&Send";
+			this.btnSend.Click += new System.EventHandler(this.btnSend_Click);
+			// 
+			// btnCancel
+			// 
+			this.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel;
+			this.btnCancel.Location = new System.Drawing.Point(325, 160);
+			this.btnCancel.Name = "btnCancel";
+			this.btnCancel.TabIndex = 2;
+			this.btnCancel.Text = "&Close";
+			this.btnCancel.Click += new System.EventHandler(this.btnCancel_Click);
+			// 
+			// MailMergeTest
+			// 
+			this.AcceptButton = this.btnSend;
+			this.AutoScaleBaseSize = new System.Drawing.Size(5, 13);
+			this.CancelButton = this.btnCancel;
+			this.ClientSize = new System.Drawing.Size(416, 197);
+			this.Controls.AddRange(new System.Windows.Forms.Control[] {
+																		  this.btnCancel,
+																		  this.btnSend,
+																		  this.txtEmailAddress,
+																		  this.label26,
+																		  this.label2,
+																		  this.label1,
+																		  this.pictureBox1,
+																		  this.lblDescription,
+																		  this.lblTitle,
+																		  this.picBackGround});
+			this.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog;
+			this.MaximizeBox = false;
+			this.MinimizeBox = false;
+			this.Name = "MailMergeTest";
+			this.ShowInTaskbar = false;
+			this.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent;
+			this.Text = clsMailMergeFunctions.strProductName + " - Test Email";
+			this.ResumeLayout(false);
+
+		}
+		#endregion
 
 		private void btnSend_Click(object sender, System.EventArgs e)
 		{

@@ -14,7 +14,7 @@ namespace MailMergePRO
 			string regInfo;
 			try
 			{
-				Registration regDriver = new Registration(enumRegisterType.rtTimeTrail,10,"CYVETO Email Merge PRO!","6.02","","http://www.vendor.example/EmailMergePRO/","http://www.vendor.example/EmailMergePRO/");
+				Registration regDriver = new Registration(enumRegisterType.Days,10,"CYVETO Email Merge PRO!","6.02","","http://www.vendor.example/EmailMergePRO/","http://www.vendor.example/EmailMergePRO/");
                 byte[] repPath = new byte[32];
 				regInfo = regDriver.Decrypt(regDriver.IsRegistered(), repPath);
 			}

@@ -335,6 +335,8 @@ namespace MailMergePRO
 		private void WizardHostForm_Load(object sender, System.EventArgs e)
 		{
             lblVersion.Text = "Version 6.02";
+            // The pages read their settings through clsSettings.GetHashValue.
+            clsSettings.loadSettingsIntoHash(Application.StartupPath + clsMailMergeFunctions.SETTINGSXMLFILEPATH);
 
 			// The order of adding sets each page's index, so MailMergeData.iWizardPage values and
 			// the hard-coded 0 and 6 in gotoStep1 depend on it.
@@ -629,7 +631,9 @@ namespace MailMergePRO
 
         private void mnuHelpCYVETOKnowledgeBase_Click(object sender, System.EventArgs e)
         {
-			System.Diagnostics.Process.Start("http://www.vendor.example/kb");
+			// Opened in the browser by name, as the other web links are: Mono's shell execute starts
+			// no handler for a bare URL.
+			System.Diagnostics.Process.Start("IExplore", "http://www.vendor.example/kb");
         }
 
         private void mnuHelpAbout_Click(object sender, System.EventArgs e)
@@ -703,7 +707,7 @@ namespace MailMergePRO
             {
                 // Opens the SentLog folder under the program's own folder; if the folder is
                 // missing, Explorer opens with no error raised here.
-                System.Diagnostics.Process.Start("explorer.exe", Application.StartupPath + "\\SentLog");
+                System.Diagnostics.Process.Start("explorer.exe", System.IO.Path.Combine(Application.StartupPath, "SentLog"));
             }
             catch (Exception ex)
             {

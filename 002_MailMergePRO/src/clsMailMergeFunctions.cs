@@ -11,6 +11,7 @@ namespace MailMergePRO
 		// Product Name
 		public const string strProductName = "CYVETO Email Merge PRO!";
 		public const string PRODUCTNAME = "CYVETO Email Merge PRO!";
+		public const string strAppName = strProductName;
 
 		// Version
 		public const string strVersion = "6.02";
@@ -126,8 +127,8 @@ namespace MailMergePRO
 		public static string CreateFile(String strAppPath)
 		{
 
-			//Create file on current date and time e.g. 2004_7_7_11_11_11.XML
-			string path = strAppPath + @"\" + strFolderName + @"\" + DateTime.Now.Year.ToString() + "_" + DateTime.Now.Month.ToString() + "_" + DateTime.Now.Day.ToString() + "_" + DateTime.Now.Hour.ToString() + "_" + DateTime.Now.Minute.ToString() + "_" + DateTime.Now.Second.ToString() + ".XML";
+			//Create file on current date and time e.g. 2004_7_7_11_11_11.xml
+			string path = strAppPath + @"\" + strFolderName + @"\" + DateTime.Now.Year.ToString() + "_" + DateTime.Now.Month.ToString() + "_" + DateTime.Now.Day.ToString() + "_" + DateTime.Now.Hour.ToString() + "_" + DateTime.Now.Minute.ToString() + "_" + DateTime.Now.Second.ToString() + ".xml";
 			// CreateNew throws if a file with the same name exists, so two logs started within the
 			// same second fail on the second.
 			FileStream fs = new FileStream(path,FileMode.CreateNew);

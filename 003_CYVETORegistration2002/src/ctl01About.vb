@@ -135,16 +135,16 @@ Friend Class ctl01About
 
     Private Sub linkCYVETO_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles linkCYVETO.LinkClicked
         'Here CYVETO link will go to
-        System.Diagnostics.Process.Start("Http://www.softwarevendor.example")
+        System.Diagnostics.Process.Start("IExplore", "Http://www.softwarevendor.example")
     End Sub
 
     Private Sub lnkDocumentation_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkDocumentation.LinkClicked
         'Here Documentation link will go to
-        System.Diagnostics.Process.Start(gobjDataColl.strProductDocoLink)
+        System.Diagnostics.Process.Start("IExplore", gobjDataColl.strProductDocoLink)
     End Sub
 
     Private Sub lnkCYVETOProducts_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lnkCYVETOProducts.LinkClicked
         'Here CYVETO Products link will go to
-        System.Diagnostics.Process.Start(gobjDataColl.strCYVETOProductsLink)
+        System.Diagnostics.Process.Start("IExplore", gobjDataColl.strCYVETOProductsLink)
     End Sub
 End Class
