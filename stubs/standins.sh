@@ -12,7 +12,7 @@ case "${1:-start}" in
     stop
     dotnet build -v q -nologo TdsServer/TdsServer.csproj >run/build.log || { cat run/build.log; exit 1; }
     mono TdsServer/bin/Debug/net48/TdsServer.exe run/mail.sqlite 1433 >run/tds.log 2>&1 & echo $! >run/tds.pid
-    python3 -m smtpd -n -c DebuggingServer 127.0.0.1:25 >run/smtp.log 2>&1 & echo $! >run/smtp.pid
+    python3 -u -m smtpd -n -c DebuggingServer 127.0.0.1:25 >run/smtp.log 2>&1 & echo $! >run/smtp.pid
     python3 RegistrationService/registration_service.py 8089 >run/registration.log 2>&1 & echo $! >run/registration.pid
     sleep 2 ;;
   stop) stop ;;

@@ -17,7 +17,7 @@ namespace MailMergePRO.Tests
 	/// keeps its files beside the running executable (Application.StartupPath), so each test puts
 	/// the shipped data files there and a timer plays the user in the dialogs the code shows.
 	/// </summary>
-	public class WizardTests : IDisposable
+	public partial class WizardTests : IDisposable
 	{
 		static readonly string AppPath = Application.StartupPath;
 		static readonly string SentLog = Path.Combine(AppPath, "SentLog");
