@@ -125,12 +125,12 @@ namespace MailMergePRO
 		}
 		#endregion
 
-		// Under Mono a page shown as an MDI child is activated without an Enter event, and the
-		// pages load their settings on Enter; Windows raises it itself.
-		protected override void OnActivated(System.EventArgs e)
+		// Under Mono a page shown again as an MDI child gets no Enter event, and the pages load
+		// their settings on Enter; Windows raises it itself.
+		protected override void OnVisibleChanged(System.EventArgs e)
 		{
-			base.OnActivated(e);
-			if (System.Type.GetType("Mono.Runtime") != null)
+			base.OnVisibleChanged(e);
+			if (Visible && System.Type.GetType("Mono.Runtime") != null)
 				OnEnter(e);
 		}
 

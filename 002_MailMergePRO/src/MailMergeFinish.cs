@@ -372,7 +372,9 @@ namespace MailMergePRO
         {
             try
             {
-                System.Diagnostics.Process.Start("IExplore",strReportFile);                
+                // The report path goes to the browser with the system's separator: Mono's argument
+                // parsing takes a backslash as an escape.
+                System.Diagnostics.Process.Start("IExplore",strReportFile.Replace('\\', Path.DirectorySeparatorChar));
             }
             catch(Exception err)
             {

@@ -230,6 +230,7 @@ namespace MailMergePRO
                 this.Controls.Add(this.lblResult);
                 this.Name = "MailMergeProcess";
                 this.Load += new System.EventHandler(this.MailMergeProcess_Load);
+                this.VisibleChanged += new System.EventHandler(this.MailMergeProcess_VisibleChanged);
                 this.Controls.SetChildIndex(this.lblResult, 0);
                 this.Controls.SetChildIndex(this.groupBox1, 0);
                 this.Controls.SetChildIndex(this.lblNote, 0);
@@ -270,6 +271,8 @@ namespace MailMergePRO
                     strResumeStatusMessage = "Resumed";
                     if (MessageBox.Show("You are just about to resume the previous email merge. Resumed process will be slower than the normal one because each email will be checked against sent emails. Do you want to proceed?", "Prosess - Resume previous Email Merge", MessageBoxButtons.OKCancel, MessageBoxIcon.Information) == DialogResult.Cancel)
                     {
+                        // Nothing runs, so the button offers the send again rather than a Stop.
+                        btnStop.Text = "Send Now";
                         return false;
                     }
                 }
@@ -855,6 +858,7 @@ namespace MailMergePRO
                     {
                         if (System.Windows.Forms.MessageBox.Show(strValidateSubject + "              Estimated time: " + strMinSend + " minutes, " + strSecSend + " seconds", "CYVETO Email Merge PRO!", MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.No)
                         {
+                            btnStop.Text = "Send Now";
                             return;
                         }
                     }

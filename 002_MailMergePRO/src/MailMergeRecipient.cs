@@ -251,7 +251,9 @@ namespace MailMergePRO
 				// the Fill methods read cells by these names, so Prepare must run first.
 				aylColumnNames = new ArrayList();
 				string strFieldNames = string.Empty;
-				// The sort handler is shared and comes from ControlUtility.
+				// The sort handler is shared and comes from ControlUtility; it is wired once, as each
+				// reload would otherwise add it again and a click would flip the order twice.
+				lvRecipient.ColumnClick -= new ColumnClickEventHandler(ControlUtility.DefaultControlUtility.listView_ColumnClick);
 				lvRecipient.ColumnClick += new ColumnClickEventHandler(ControlUtility.DefaultControlUtility.listView_ColumnClick);
 
 				if (!clsMailMergeFunctions.blSQLDB) 

@@ -197,6 +197,7 @@ namespace MailMergePRO
             this.txtConnectionString.Size = new System.Drawing.Size(440, 56);
             this.txtConnectionString.TabIndex = 82;
             this.txtConnectionString.Text = "";
+            this.txtConnectionString.Leave += new System.EventHandler(this.txtConnectionString_Leave);
             // 
             // btnViewData
             // 
@@ -568,6 +569,27 @@ namespace MailMergePRO
                     "  Error details: " + exc.Message, clsMailMergeFunctions.strAppName,
                     MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
             }
+		}
+
+		/// <summary>
+		/// A connection string typed or changed here lists its tables the way Load does for the
+		/// saved one, and sets the database type that the later steps follow.
+		/// </summary>
+		private void txtConnectionString_Leave(object sender, System.EventArgs e)
+		{
+			if(!txtConnectionString.Modified)
+				return;
+			txtConnectionString.Modified = false;
+			if(txtConnectionString.Text.ToLower().IndexOf("jet")>0)
+			{
+				this.getTableListOledb();
+				clsMailMergeFunctions.blSQLDB = false;
+			}
+			else if(txtConnectionString.Text.ToLower().IndexOf("sql")>0)
+			{
+				getTableListSQL();
+				clsMailMergeFunctions.blSQLDB = true;
+			}
 		}
 
 		private void cboTable_SelectedIndexChanged(object sender, System.EventArgs e)

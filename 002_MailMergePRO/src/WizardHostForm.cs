@@ -655,6 +655,7 @@ namespace MailMergePRO
             intCurrentPage=0;
             btnNext.Enabled = true;
             btnFinish.Enabled = false;
+            btnCancel.Enabled = true;
         }
 
         public void gotoFinish()

@@ -36,7 +36,9 @@ namespace MailMergePRO
                     for (int i = 0; i <= xmlnode.ChildNodes.Count - 1; i++)
                     {
                         // Add XML node name and innertest to hash 
-                        OldLogHash.Add(i, xmlnode.ChildNodes[i].InnerText);
+                        // A failed attempt (Sent="False") was not sent, so a resume mails it again.
+                        if (((XmlElement)xmlnode.ChildNodes[i]).GetAttribute("Sent") != "False")
+                            OldLogHash.Add(i, xmlnode.ChildNodes[i].InnerText);
                     }
                 }
                 return true;
