@@ -1,6 +1,9 @@
 Imports System.Reflection
 Imports DrareRen.DataGridColumns
 
+' Windows Forms under Mono draws through libgdiplus, which crashes when two threads draw at once.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class FrmDGTests
 
   Friend Shared Sub Raise(ByVal c As Control, ByVal name As String, ByVal e As EventArgs)
