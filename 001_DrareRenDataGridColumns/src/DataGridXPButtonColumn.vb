@@ -1,5 +1,3 @@
-Imports System.Windows.Forms.VisualStyles
-
 ''' -----------------------------------------------------------------------------
 ''' Class:      DataGridXPButtonColumn
 ''' 
@@ -50,7 +48,12 @@ Public Class DataGridXPButtonColumn
 
   Protected Overloads Overrides Sub Paint(ByVal g As Graphics, ByVal bounds As Rectangle, ByVal source As CurrencyManager, ByVal rowNum As Integer, ByVal backBrush As Brush, ByVal foreBrush As Brush, ByVal alignToRight As Boolean)
     g.FillRectangle(backBrush, bounds)
-    ButtonRenderer.DrawButton(g, Rectangle.Inflate(bounds, -1, -1), Me.CellText(source, rowNum), Control.DefaultFont, False, PushButtonState.Normal)
+    ControlPaint.DrawButton(g, bounds, ButtonState.Normal)
+    Dim centred As New StringFormat
+    centred.Alignment = StringAlignment.Center
+    centred.LineAlignment = StringAlignment.Center
+    centred.FormatFlags = StringFormatFlags.NoWrap
+    g.DrawString(Me.CellText(source, rowNum), Control.DefaultFont, SystemBrushes.ControlText, RectangleF.op_Implicit(bounds), centred)
   End Sub
 
   Protected Overrides Sub SetDataGridInColumn(ByVal value As DataGrid)

@@ -655,7 +655,8 @@ namespace MailMergePRO
             intCurrentPage=0;
             btnNext.Enabled = true;
             btnFinish.Enabled = false;
-            btnCancel.Enabled = true;
+            // Cancel and the update link come back with step 1's usual states.
+            SetButtonStates();
         }
 
         public void gotoFinish()
