@@ -111,6 +111,12 @@ namespace MailMergePRO.Tests
 		[Fact]
 		public void StartShowsTheRegistrationStatus()
 		{
+			// A fresh trial, as the library's Unregister leaves it, whatever earlier runs counted.
+			new CYVETO.Registration2002.Registration(CYVETO.Registration2002.enumRegisterType.Days, 10, "CYVETO Email Merge PRO!", "6.02", "", "", "");
+			object methods = Activator.CreateInstance(typeof(CYVETO.Registration2002.Registration).Assembly.GetType("CYVETO.Registration2002.PublicMethods"), true);
+			methods.GetType().GetMethod("ClearFromHiddenXMLRegistrationFile").Invoke(methods, null);
+			methods.GetType().GetMethod("ClearRegistryKeys").Invoke(methods, null);
+			File.Delete(Path.Combine(Path.GetDirectoryName(typeof(CYVETO.Registration2002.Registration).Assembly.Location), "common.cyveto"));
 			string status = null;
 			bool evaluating = false;
 			user = f =>
