@@ -28,7 +28,7 @@ namespace MailMergePRO.Tests
 		{
 			if (Directory.Exists(Path.Combine(AppPath, "Report")))
 				Directory.Delete(Path.Combine(AppPath, "Report"), true);
-			using (SqlConnection db = new SqlConnection("Data Source=127.0.0.1,1433;Initial Catalog=Mail;User ID=sa;Password=x"))
+			using (SqlConnection db = new SqlConnection(StandInDatabase.Replace("Provider=SQLOLEDB.1;", "")))
 			{
 				db.Open();
 				new SqlCommand("DROP TABLE IF EXISTS Subscribers; CREATE TABLE Subscribers (Email varchar(100), FirstName varchar(50))", db).ExecuteNonQuery();
@@ -41,10 +41,9 @@ namespace MailMergePRO.Tests
 				}
 			}
 			string[] settings = { "Newsletter", NewsletterFile(), "EmailFrom", "news@example.org", "EmailSubject", subject, "MailServer", mailServer,
-				"EmailDatabase", "Provider=SQLOLEDB.1;Data Source=127.0.0.1,1433;Initial Catalog=Mail;User ID=sa;Password=x",
-				"EmailTableName", "Subscribers", "EmailTableField_Email", "Email" };
+				"EmailDatabase", StandInDatabase, "EmailTableName", "Subscribers", "EmailTableField_Email", "Email" };
 			for (int i = 0; i < settings.Length; i += 2)
-				clsSettings.UpdateSettingsIntoXML(settings[i], settings[i + 1], AppPath + clsMailMergeFunctions.SETTINGSXMLFILEPATH);
+				Save(settings[i], settings[i + 1]);
 			clsMailMergeFunctions.blSQLDB = true;
 			clsMailMergeFunctions.sMessageHeader = clsMailMergeFunctions.sMessageFooter = "";
 			clsMailMergeFunctions.sMessageBody = "<p>Dear «FirstName»,</p>";
@@ -72,16 +71,10 @@ namespace MailMergePRO.Tests
 			return log.DocumentElement;
 		}
 
-		// Runs a page's event handler as a click on it would.
-		static void Click(object page, string handler)
-		{
-			page.GetType().GetMethod(handler, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(page, new object[2]);
-		}
-
 		static void SendNow(WizardHostForm host)
 		{
 			host.GotoPageNumber((int)MailMergeData.iWizardPage.Process);
-			Click(Page(host), "btnStop_Click");
+			Call(Page(host), "btnStop_Click");
 		}
 
 		[Fact]
@@ -100,13 +93,13 @@ namespace MailMergePRO.Tests
 				Assert.Equal("3 emails sent successfully .", Ctl<Label>(finish, "lblResult").Text);
 				string report = Directory.GetFiles(Path.Combine(AppPath, "Report")).Single();
 				Assert.Contains("<td>" + subject + "</td>", File.ReadAllText(report));
-				Click(finish, "llblReport_LinkClicked");
+				Call(finish, "llblReport_LinkClicked");
 				for (int i = 0; i < 50 && !File.ReadAllText(hostsLog).Contains("IExplore"); i++)
 					Thread.Sleep(100);
 				Assert.Contains("Beep", File.ReadAllText(hostsLog));
 				Assert.Contains("IExplore " + report, File.ReadAllText(hostsLog));
 
-				Click(finish, "llblStart_LinkClicked");
+				Call(finish, "llblStart_LinkClicked");
 				Assert.Equal(0, PageIndex(host));
 			}
 		}
@@ -120,15 +113,15 @@ namespace MailMergePRO.Tests
 				BaseWizardForm process = Page(host);
 				// Stop is pressed while the first mail goes out: the run ends before the second.
 				Label sending = Ctl<Label>(process, "lblEmail");
-				sending.TextChanged += (o, e) => { if (sending.Text == Rows[0]) Click(process, "btnStop_Click"); };
-				Click(process, "btnStop_Click");
+				sending.TextChanged += (o, e) => { if (sending.Text == Rows[0]) Call(process, "btnStop_Click"); };
+				Call(process, "btnStop_Click");
 				Assert.Equal("Start", Ctl<Button>(process, "btnStop").Text);
 				Assert.Single(Mails());
 				Assert.Equal("", SentLogOf(0).GetAttribute("Status"));
 
 				Thread.Sleep(1000); // a sent log is named by the second it starts
 				answer = "Yes";
-				Click(process, "btnStop_Click");
+				Call(process, "btnStop_Click");
 				Assert.StartsWith("The last sending process has been stopped and \nonly 1 emails were sent", messages.Single());
 				Assert.Equal(Rows, Addressees());
 				Assert.Equal("Completed", SentLogOf(1).GetAttribute("Status"));
@@ -151,7 +144,7 @@ namespace MailMergePRO.Tests
 				SendNow(host);
 				Assert.Equal("Send Now", Ctl<Button>(Page(host), "btnStop").Text);
 				answer = "OK";
-				Click(Page(host), "btnStop_Click");
+				Call(Page(host), "btnStop_Click");
 				Assert.All(messages, m => Assert.StartsWith("You are just about to resume the previous email merge.", m));
 				Assert.Equal(new[] { Rows[1] }, Addressees());
 				Assert.Equal("Resumed", SentLogOf(1).GetAttribute("Resumed"));
@@ -182,7 +175,7 @@ namespace MailMergePRO.Tests
 			{
 				test.Show();
 				Ctl<TextBox>(test, "txtEmailAddress").Text = "tester@example.org";
-				Click(test, "btnSend_Click");
+				Call(test, "btnSend_Click");
 				Assert.Equal("The email has been successfully sent to tester@example.org", messages.Single());
 				Assert.Equal(new[] { "tester@example.org" }, Addressees());
 			}

@@ -78,9 +78,10 @@ namespace MailMergePRO.Tests
 
 		static T Ctl<T>(object form, string name) { return (T)Field(form, name); }
 
+		// Runs a page's event handler as a click on it would; the handlers read neither argument.
 		static void Call(object o, string method)
 		{
-			o.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(o, new object[] { o, EventArgs.Empty });
+			o.GetType().GetMethod(method, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(o, new object[2]);
 		}
 
 		static WizardHostForm ShowHost()
