@@ -733,7 +733,8 @@ namespace MailMergePRO
 
                     //Setup Attachments
                     if (strAttachFilePath != "")
-                        objMailMessage.Attachments.Add(new MailAttachment(strAttachFilePath));
+                        foreach (string strAttachFile in strAttachFilePath.Split(';'))
+                            objMailMessage.Attachments.Add(new MailAttachment(strAttachFile));
 
                     // SmtpServer is static and is set again before every send, so a changed
                     // setting applies to the next mail.

@@ -105,6 +105,21 @@ namespace MailMergePRO.Tests
 		}
 
 		[Fact]
+		public void SendNowAttachesEachFileOfTheList()
+		{
+			string[] files = { Path.Combine(Path.GetTempPath(), "mailmerge-a.txt"), Path.Combine(Path.GetTempPath(), "mailmerge-b.txt") };
+			foreach (string file in files)
+				File.WriteAllText(file, "attached");
+			using (WizardHostForm host = Prepare("127.0.0.1"))
+			{
+				Save("EmailAttach", string.Join(";", files));
+				SendNow(host);
+				Assert.Equal(Rows, Addressees());
+				Assert.All(Mails(), m => Assert.True(m.Contains("mailmerge-a.txt") && m.Contains("mailmerge-b.txt"), m));
+			}
+		}
+
+		[Fact]
 		public void StopThenStartOffersToResumeAndSendsTheRest()
 		{
 			using (WizardHostForm host = Prepare("127.0.0.1"))

@@ -112,11 +112,12 @@ namespace MailMergePRO.Tests
 		[Fact]
 		public void StartShowsTheRegistrationStatus()
 		{
-			// A fresh trial, as the library's Unregister leaves it, whatever earlier runs counted.
+			// A fresh trial, as on a first start, whatever earlier runs counted: the file, the hidden
+			// copy and the registry key where the library keeps the trial are deleted.
 			new CYVETO.Registration2002.Registration(CYVETO.Registration2002.enumRegisterType.Days, 10, "CYVETO Email Merge PRO!", "6.02", "", "", "");
-			object methods = Activator.CreateInstance(typeof(CYVETO.Registration2002.Registration).Assembly.GetType("CYVETO.Registration2002.PublicMethods"), true);
-			methods.GetType().GetMethod("ClearFromHiddenXMLRegistrationFile").Invoke(methods, null);
-			methods.GetType().GetMethod("ClearRegistryKeys").Invoke(methods, null);
+			Type global = typeof(CYVETO.Registration2002.Registration).Assembly.GetType("CYVETO.Registration2002.Global");
+			File.Delete((string)global.GetProperty("gstrHiddenFileLocation").GetValue(null));
+			Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree((string)global.GetProperty("gstrRegistryLocation").GetValue(null), false);
 			File.Delete(Path.Combine(Path.GetDirectoryName(typeof(CYVETO.Registration2002.Registration).Assembly.Location), "common.cyveto"));
 			string status = null;
 			bool evaluating = false;
@@ -140,6 +141,60 @@ namespace MailMergePRO.Tests
 			typeof(Startup).GetMethod("Main", BindingFlags.Static | BindingFlags.NonPublic).Invoke(null, null);
 			Assert.True(evaluating);
 			Assert.Equal(" The Product is unregistered and still on trial", status);
+		}
+
+		// Presses a button of the registration wizard (frmWizard) when it is the form shown.
+		static Func<Form, bool> InWizard(params string[] buttons)
+		{
+			return f =>
+			{
+				if (f.GetType().Name != "frmWizard")
+					return false;
+				foreach (string button in buttons)
+					((Button)f.Controls[button]).PerformClick();
+				return true;
+			};
+		}
+
+		[Fact]
+		public void HelpAboutClosedWithOkLeavesTheWizardGoingOnToStep2()
+		{
+			using (WizardHostForm host = ShowHost())
+			{
+				user = InWizard("cmdAccept");
+				Call(host, "mnuHelpAbout_Click");
+				Assert.Null(user);
+				Ctl<Button>(host, "btnNext").PerformClick();
+				Assert.Equal(1, PageIndex(host));
+			}
+		}
+
+		[Fact]
+		public void MenusAndLinksAskForThePageTheFolderAndTheUpdater()
+		{
+			File.WriteAllText(hostsLog, "");
+			Environment.SetEnvironmentVariable("STUBS_LOG", hostsLog);
+			using (WizardHostForm host = ShowHost())
+			{
+				Call(host, "mnuHelpCYVETOKnowledgeBase_Click");
+				Call(host, "menuItem2_Click");
+				Call(host, "lnkCheckForUpdate_LinkClicked");
+				// The privacy link of the About box, which then goes Register Now > OK.
+				Func<Form, bool> registerThenOk = InWizard("cmdNext", "cmdAccept");
+				user = f =>
+				{
+					if (f.GetType().Name == "frmWizard")
+						Call(f, "lklPrivacy_LinkClicked");
+					return registerThenOk(f);
+				};
+				Call(host, "mnuHelpAbout_Click");
+				Ctl<Button>(host, "btnNext").PerformClick();
+				Assert.Equal(1, PageIndex(host));
+			}
+			string[] asked = { "IExplore http://www.vendor.example/kb", "explorer.exe " + SentLog, "wiseupdt.exe", "IExplore http://www.company.example/company/privacy.aspx" };
+			for (int i = 0; i < 50 && !asked.All(File.ReadAllText(hostsLog).Contains); i++)
+				System.Threading.Thread.Sleep(100);
+			Assert.All(asked, a => Assert.Contains(a, File.ReadAllText(hostsLog)));
 		}
 
 		[Fact]
@@ -276,10 +331,17 @@ namespace MailMergePRO.Tests
 				Assert.Contains("There are no errors in the log", messages);
 			}
 			clsEmailLogWriter.AddErrorIntoXML(AppPath + clsMailMergeFunctions.ERRORLOGPATH, "Error", "bad@example.org", "June news", "Mailbox unavailable", "2026-01-02");
-			MailMergePROLog log = MailMergePROLog.GetMailMergeLog;
-			log.Show();
-			DataView errors = (DataView)Ctl<DataGrid>(log, "dgdErrorLog").DataSource;
-			log.Hide();
+			DataView errors = null;
+			user = f =>
+			{
+				if (!(f is MailMergePROLog))
+					return false;
+				errors = (DataView)Ctl<DataGrid>(f, "dgdErrorLog").DataSource;
+				Ctl<Button>(f, "btnOK").PerformClick();
+				return true;
+			};
+			using (WizardHostForm host = ShowHost())
+				Call(host, "menuItem3_Click");
 			Assert.Equal(1, errors.Count);
 			Assert.Equal("bad@example.org", errors[0]["EmailTo"]);
 			Assert.Equal("Mailbox unavailable", errors[0]["ErrorDescription"]);

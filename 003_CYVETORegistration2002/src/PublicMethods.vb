@@ -101,15 +101,19 @@ Friend Class PublicMethods
     End Function
 
     ''' <summary>
-    ''' A fresh trial of the length the calling program asked for, in both files.
+    ''' Writes the trial that the hidden copy holds back to both files, or, where it holds none, a
+    ''' fresh trial of the length the calling program asked for.
     ''' </summary>
     Public Function CreateXMLRegistrationFile() As Boolean
         Try
-            Dim tblProduct As New DataTable(TableName)
-            tblProduct.Columns.Add("Value")
-            For Each strValue As String In New String() {"", "False", gobjDataColl.intTrialLength, gobjDataColl.intTrialLength, "", "False"}
-                tblProduct.Rows.Add(Encrypt(strValue))
-            Next
+            Dim tblProduct As DataTable = ReadTable(gstrHiddenFileLocation)
+            If tblProduct Is Nothing Then
+                tblProduct = New DataTable(TableName)
+                tblProduct.Columns.Add("Value")
+                For Each strValue As String In New String() {"", "False", gobjDataColl.intTrialLength, gobjDataColl.intTrialLength, "", "False"}
+                    tblProduct.Rows.Add(Encrypt(strValue))
+                Next
+            End If
             WriteTable(gstrXMLFileLocation, tblProduct)
             WriteTable(gstrHiddenFileLocation, tblProduct)
             Return True
@@ -118,24 +122,32 @@ Friend Class PublicMethods
         End Try
     End Function
 
+    ''' <summary>
+    ''' Takes the registration (registered to, the key and the flag) out of the product's values and
+    ''' keeps them in the hidden copy, so the days or uses left stay as they were.
+    ''' </summary>
     Public Function ClearFromHiddenXMLRegistrationFile() As Boolean
         Try
-            Dim dsHidden As DataSet = ReadFile(gstrHiddenFileLocation)
-            If dsHidden.Tables.Contains(TableName) Then dsHidden.Tables.Remove(TableName)
-            dsHidden.WriteXml(gstrHiddenFileLocation, XmlWriteMode.WriteSchema)
+            Dim tblProduct As DataTable = ReadTable(gstrXMLFileLocation)
+            If tblProduct Is Nothing Then tblProduct = ReadTable(gstrHiddenFileLocation)
+            If tblProduct IsNot Nothing Then
+                tblProduct.Rows(XMLRowNumber.RegisteredTo)(0) = Encrypt("")
+                tblProduct.Rows(XMLRowNumber.IsRegistered)(0) = Encrypt("False")
+                tblProduct.Rows(XMLRowNumber.RegistrationKey)(0) = Encrypt("")
+                WriteTable(gstrHiddenFileLocation, tblProduct)
+            End If
             Return True
         Catch
             Return False
         End Try
     End Function
 
+    ''' <summary>
+    ''' The key holds no part of the registration, only the day the trial's days were last counted:
+    ''' it stays, or the days passed since then would never be counted.
+    ''' </summary>
     Public Function ClearRegistryKeys() As Boolean
-        Try
-            Registry.CurrentUser.DeleteSubKeyTree(gstrRegistryLocation, False)
-            Return True
-        Catch
-            Return False
-        End Try
+        Return True
     End Function
 
     Private ReadOnly Property TableName() As String

@@ -131,6 +131,15 @@ Partial Friend Class frmWizard
 	End Sub
 
     ''' <summary>
+    ''' The wizard ends itself with Hide. Shown as a dialog, it ends through DialogResult, which
+    ''' hides it all the same but also enables again the windows that the dialog disabled: Mono
+    ''' leaves them disabled after a plain Hide.
+    ''' </summary>
+    Public Shadows Sub Hide()
+        If Me.Modal Then Me.DialogResult = DialogResult.OK Else MyBase.Hide()
+    End Sub
+
+    ''' <summary>
     ''' Hide rather than Close keeps the form and its state for the caller to read.
     ''' </summary>
     Sub cmdAccept_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdAccept.Click

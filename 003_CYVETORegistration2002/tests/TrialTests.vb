@@ -10,14 +10,13 @@ Imports Microsoft.Win32
 Public Class TrialTests
 
     ''' <summary>
-    ''' A registration of a test product with its trial state (file, hidden copy, key) cleared.
+    ''' A registration of a test product with its trial state (file, hidden copy, key) deleted.
     ''' </summary>
     Friend Shared Function NewTrial(ByVal type As enumRegisterType, ByVal count As Integer) As Registration
         Dim reg As New Registration(type, count, "Trial Test Product", "2.1", "Sends mail[br]Merges", "http://127.0.0.1/doc", "http://127.0.0.1/products")
-        Dim methods As New PublicMethods
-        methods.ClearFromHiddenXMLRegistrationFile()
         IO.File.Delete(gstrXMLFileLocation)
-        methods.ClearRegistryKeys()
+        IO.File.Delete(gstrHiddenFileLocation)
+        Registry.CurrentUser.DeleteSubKeyTree(gstrRegistryLocation, False)
         Return reg
     End Function
 
@@ -130,16 +129,30 @@ Public Class TrialTests
     End Sub
 
     <Fact>
-    Public Sub DoubleClickOnUnregisterClearsTheStateAndMakesAFreshFile()
+    Public Sub DoubleClickOnUnregisterTakesTheRegistrationAndLeavesTheTrial()
         Dim reg As Registration = NewTrial(enumRegisterType.Days, 10)
+        Dim methods As New PublicMethods
+        Dim unregister As Action(Of frmWizard) = Sub(w) GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(w.lblUnregester, New Object() {EventArgs.Empty})
         Assert.Equal("Trialling", Start(reg, AddressOf GoOn))
         SetDaysBack(10)
 
-        Play(AddressOf reg.ShowAbout, Sub(w) GetType(Control).GetMethod("OnDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(w.lblUnregester, New Object() {EventArgs.Empty}))
+        ' An expired trial stays expired.
+        Assert.Equal("Unregistered", Start(reg, unregister))
+        Assert.Equal("Unregistered", Start(reg, AddressOf GoOn))
+        Assert.Equal(0, methods.UsesRemaining(enumRegisterType.Days))
 
-        Assert.Null(Registry.CurrentUser.OpenSubKey(gstrRegistryLocation))
-        Assert.Equal(10, New PublicMethods().UsesRemaining(enumRegisterType.Days))
+        ' A registered product, with 7 days left when its key was accepted, goes back to them.
+        reg = NewTrial(enumRegisterType.Days, 10)
         Assert.Equal("Trialling", Start(reg, AddressOf GoOn))
+        SetDaysBack(3)
+        Assert.Equal("Trialling", Start(reg, AddressOf GoOn))
+        methods.WriteXMLFile(XMLRowNumber.RegisteredTo, "Ann")
+        methods.WriteXMLFile(XMLRowNumber.IsRegistered, "True")
+        Play(AddressOf reg.ShowAbout, unregister)
+        Assert.Equal("False", methods.ReadXMLFile(XMLRowNumber.IsRegistered))
+        Assert.Equal("", methods.ReadXMLFile(XMLRowNumber.RegisteredTo))
+        Assert.Equal("Trialling", Start(reg, AddressOf GoOn))
+        Assert.Equal(7, methods.UsesRemaining(enumRegisterType.Days))
     End Sub
 
 End Class
