@@ -157,7 +157,7 @@ namespace MailMergePRO.Tests
 		}
 
 		[Fact]
-		public void HelpAboutClosedWithOkLeavesTheWizardGoingOnToStep2()
+		public void HelpAboutClosedWithOkLeavesTheMainWindowGoingOnToStep2()
 		{
 			using (WizardHostForm host = ShowHost())
 			{
