@@ -388,8 +388,7 @@ namespace MailMergePRO
                 return;
 
             txtConnectionString.Text = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + dlgDatabase.FileName + ";Persist Security Info=False";
-            this.getTableListOledb();
-            clsMailMergeFunctions.blSQLDB = false;
+            getTableList();
         }
 
         private void btnBack_Click(object sender, System.EventArgs e)
@@ -503,24 +502,7 @@ namespace MailMergePRO
                 }
 
                 if (txtConnectionString.Text.Length > 0)
-                {
-                    // Jet is tested before "sql", so a Jet string whose path or name contains
-                    // "sql" still goes the OLE DB route. The test is "> 0", so a match at the very
-                    // start of the string is not counted.
-                    if (txtConnectionString.Text.ToLower().IndexOf("jet") > 0)
-                    {
-                        this.getTableListOledb();
-                        clsMailMergeFunctions.blSQLDB = false;
-                    }
-                    else if (txtConnectionString.Text.ToLower().IndexOf("sql") > 0)
-                    {
-                        getTableListSQL();
-                        // The flag is set even when loading the table list fails, because
-                        // getTableListSQL catches its own errors. It follows the connection-string
-                        // text, not whether the connection worked.
-                        clsMailMergeFunctions.blSQLDB = true;
-                    }
-                }
+                    getTableList();
 
             }
             catch (Exception exc)
@@ -580,14 +562,29 @@ namespace MailMergePRO
 			if(!txtConnectionString.Modified)
 				return;
 			txtConnectionString.Modified = false;
-			if(txtConnectionString.Text.ToLower().IndexOf("jet")>0)
+			getTableList();
+		}
+
+		/// <summary>
+		/// Lists the tables of the database that the connection string names and sets the
+		/// database type that the later steps follow.
+		/// </summary>
+		private void getTableList()
+		{
+			// Jet is tested before "sql", so a Jet string whose path or name contains
+			// "sql" still goes the OLE DB route. The test is "> 0", so a match at the very
+			// start of the string is not counted.
+			if (txtConnectionString.Text.ToLower().IndexOf("jet") > 0)
 			{
 				this.getTableListOledb();
 				clsMailMergeFunctions.blSQLDB = false;
 			}
-			else if(txtConnectionString.Text.ToLower().IndexOf("sql")>0)
+			else if (txtConnectionString.Text.ToLower().IndexOf("sql") > 0)
 			{
 				getTableListSQL();
+				// The flag is set even when loading the table list fails, because
+				// getTableListSQL catches its own errors. It follows the connection-string
+				// text, not whether the connection worked.
 				clsMailMergeFunctions.blSQLDB = true;
 			}
 		}

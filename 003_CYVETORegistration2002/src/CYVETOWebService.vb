@@ -6,8 +6,8 @@ Imports System.Xml.Serialization
 Namespace CYVETOWebService
 
     ''' <summary>
-    ''' SOAP proxy of the registration web service. Url starts from WebserviceURL; the callers set
-    ''' Credentials.
+    ''' SOAP proxy of the registration web service. Url starts from WebserviceURL and Credentials
+    ''' from the web service account in Global; a caller may set other credentials.
     ''' </summary>
     <DebuggerStepThrough(), DesignerCategory("code"), _
      WebServiceBinding(Name:="RegistrationSoap", [Namespace]:="http://tempuri.org/")> _
@@ -17,6 +17,7 @@ Namespace CYVETOWebService
         Public Sub New()
             MyBase.New()
             Me.Url = New PublicMethods().WebserviceURL()
+            Me.Credentials = New System.Net.NetworkCredential(gstrWebServiceUserName, gstrWebServicePassword, gstrWebServiceDomain)
         End Sub
 
         <SoapDocumentMethod("http://tempuri.org/ClientContactLoginSelect", RequestNamespace:="http://tempuri.org/", ResponseNamespace:="http://tempuri.org/", Use:=System.Web.Services.Description.SoapBindingUse.Literal, ParameterStyle:=SoapParameterStyle.Wrapped)> _

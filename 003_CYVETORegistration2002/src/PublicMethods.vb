@@ -45,14 +45,7 @@ Friend Class PublicMethods
     ''' days passed since the day in the registry key.
     ''' </summary>
     Public Function CheckRegistration() As String
-        If ReadTable(gstrXMLFileLocation) Is Nothing Then
-            Dim tblHidden As DataTable = ReadTable(gstrHiddenFileLocation)
-            If tblHidden Is Nothing Then
-                CreateXMLRegistrationFile()
-            Else
-                WriteTable(gstrXMLFileLocation, tblHidden)
-            End If
-        End If
+        If ReadTable(gstrXMLFileLocation) Is Nothing Then CreateXMLRegistrationFile()
 
         If ReadXMLFile(XMLRowNumber.IsRegistered) = "True" Then Return "Registered"
 

@@ -42,7 +42,6 @@ Friend Class ctl07Payment
         Dim dblPrice As Double = 0
         Try
             Dim objWS As New CYVETOWebService.Registration
-            objWS.Credentials = New System.Net.NetworkCredential(gstrWebServiceUserName, gstrWebServicePassword, gstrWebServiceDomain)
             dblPrice = objWS.ProductPriceSelect(gobjDataColl.txtProductName, gobjDataColl.txtProductVersion, gobjDataColl.cboCurrency)
         Catch
         End Try

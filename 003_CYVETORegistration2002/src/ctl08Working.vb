@@ -35,7 +35,6 @@ Friend Class ctl08Working
             Dim intOrderID As Integer = 0
             Try
                 Dim objWS As New CYVETOWebService.Registration
-                objWS.Credentials = New System.Net.NetworkCredential(gstrWebServiceUserName, gstrWebServicePassword, gstrWebServiceDomain)
                 With gobjDataColl
                     intOrderID = objWS.RegistrationOrderInsert(Contact(), .txtProductName, .txtProductVersion, .cboCurrency, .cboPaymentType, .TxtCardName, .txtCardNo, .txtExpiryDate, .txtPaymentDetails)
                 End With

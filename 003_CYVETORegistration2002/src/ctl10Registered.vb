@@ -41,7 +41,6 @@ Friend Class ctl10Registered
         MyFormWorking.Refresh()
         Try
             Dim objWS As New CYVETOWebService.Registration
-            objWS.Credentials = New System.Net.NetworkCredential(gstrWebServiceUserName, gstrWebServicePassword, gstrWebServiceDomain)
             strRegisteredTo = objWS.RegistrationIDVerify(gobjDataColl.txtRegBox, gobjDataColl.txtProductName, gobjDataColl.txtProductVersion)
             lblResult.Text = "The registration key " & gobjDataColl.txtRegBox & " was not accepted. Please check the key and try again."
         Catch ex As Exception
