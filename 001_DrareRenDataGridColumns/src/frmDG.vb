@@ -231,8 +231,9 @@ Public Class frmDG
 
 #Region " Handle Ok/Cancel "
   Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
-    ' CurrentRowIndex is the row's position in the grid's current view.
-    Dim w As Integer = Me.DataGrid1.CurrentRowIndex
+    ' CurrentRowIndex is the row's position in the grid's current view, which a click on a
+    ' column heading sorts; the caller gets the row's index in Tbl, as StartRow is.
+    Dim w As Integer = Me.Tbl.Rows.IndexOf(Me.Tbl.DefaultView(Me.DataGrid1.CurrentRowIndex).Row)
     Me.ReturnRow = w
     Me.Close()
   End Sub
@@ -245,7 +246,9 @@ Public Class frmDG
 
   Private Sub btnOk_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOk.MouseEnter
     Dim b As Button = CType(sender, Button)
-    ' Clearing and repainting first keeps the old image from showing under the new one.
+    ' Clearing and repainting first keeps the old image from showing under the new one. Each
+    ' image is made anew, so the old one is disposed.
+    If Not b.Image Is Nothing Then b.Image.Dispose()
     b.Image = Nothing
     b.Refresh()
     b.Image = Me.StringImage(gifO1)
@@ -253,6 +256,7 @@ Public Class frmDG
 
   Private Sub btnOk_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnOk.MouseLeave
     Dim b As Button = CType(sender, Button)
+    If Not b.Image Is Nothing Then b.Image.Dispose()
     b.Image = Nothing
     b.Refresh()
     b.Image = Me.StringImage(gifO0)
@@ -260,6 +264,7 @@ Public Class frmDG
 
   Private Sub btnCancel_MouseEnter(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.MouseEnter
     Dim b As Button = CType(sender, Button)
+    If Not b.Image Is Nothing Then b.Image.Dispose()
     b.Image = Nothing
     b.Refresh()
     b.Image = Me.StringImage(gifC1)
@@ -267,6 +272,7 @@ Public Class frmDG
 
   Private Sub btnCancel_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnCancel.MouseLeave
     Dim b As Button = CType(sender, Button)
+    If Not b.Image Is Nothing Then b.Image.Dispose()
     b.Image = Nothing
     b.Refresh()
     b.Image = Me.StringImage(gifC0)

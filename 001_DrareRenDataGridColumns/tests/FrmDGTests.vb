@@ -35,6 +35,18 @@ Public Class FrmDGTests
     f.DataGrid1.CurrentRowIndex = 3
     f.btnOk.PerformClick()
     Assert.Equal(3, f.ReturnRow)
+
+    ' A click on the Name heading sorts the rows by name: "Zoe", Tbl's row 0, goes to the bottom.
+    f = Lookup(1, 1)
+    f.Tbl.Rows(0)("Name") = "Zoe"
+    Dim cell As Rectangle = f.DataGrid1.GetCellBounds(0, 1)
+    Dim heading As New MouseEventArgs(MouseButtons.Left, 1, cell.X + 5, cell.Y - 5, 0)
+    Assert.Equal(DataGrid.HitTestType.ColumnHeader, f.DataGrid1.HitTest(heading.X, heading.Y).Type)
+    Raise(f.DataGrid1, "OnMouseDown", heading)
+    f.DataGrid1.CurrentRowIndex = 3
+    Assert.Equal("Zoe", f.DataGrid1(3, 1))
+    f.btnOk.PerformClick()
+    Assert.Equal(0, f.ReturnRow)
   End Sub
 
   <Fact>

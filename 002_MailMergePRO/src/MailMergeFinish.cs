@@ -312,6 +312,7 @@ namespace MailMergePRO
 
 			string strContent = string.Empty;
 			strContent = sr.ReadToEnd();
+			sr.Close();
 			return strContent; 
 		}
 
@@ -385,7 +386,8 @@ namespace MailMergePRO
 
         private void llblStart_LinkClicked(object sender, System.Windows.Forms.LinkLabelLinkClickedEventArgs e)
         {
-            llblReport.Visible =true;
+            // Hidden until the next run's report is written.
+            llblReport.Visible =false;
             ((WizardHostForm)ParentForm).gotoStep1(sender,e);
             // Cleared after gotoStep1 so that the next visit to this page writes a new report for
             // the new run.

@@ -61,8 +61,8 @@ namespace MailMergePRO
 			// default body path for the newsletter
 			string sPath = clsSettings.GetHashValue("Newsletter");
 			
-			// The path is shown in parentheses. GetBody strips them again before opening it, so
-			// the label text and GetBody must change together.
+			// The path is shown in parentheses. GetBody takes off the first and last character again
+			// before opening it, so the label text and GetBody must change together.
 			lblBodyPath.Text = "(" + sPath + ")";			
 
 			if(chkBody.Checked == true)
@@ -367,7 +367,7 @@ namespace MailMergePRO
 			// btnPreview
 			// 
 			this.btnPreview.Anchor = (System.Windows.Forms.AnchorStyles)(System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Right);
-			this.btnPreview.DialogResult = System.Windows.Forms.DialogResult.OK;
+			this.btnPreview.DialogResult = System.Windows.Forms.DialogResult.None;
 			this.btnPreview.Location = new System.Drawing.Point(480, 528);
 			this.btnPreview.Name = "btnPreview";
 			this.btnPreview.TabIndex = 95;
@@ -377,7 +377,7 @@ namespace MailMergePRO
 			// btnCheck
 			// 
 			this.btnCheck.Anchor = (System.Windows.Forms.AnchorStyles)(System.Windows.Forms.AnchorStyles.Bottom | System.Windows.Forms.AnchorStyles.Right);
-			this.btnCheck.DialogResult = System.Windows.Forms.DialogResult.OK;
+			this.btnCheck.DialogResult = System.Windows.Forms.DialogResult.None;
 			this.btnCheck.Location = new System.Drawing.Point(384, 528);
 			this.btnCheck.Name = "btnCheck";
 			this.btnCheck.Size = new System.Drawing.Size(80, 23);
@@ -618,6 +618,8 @@ namespace MailMergePRO
 			{
 				// error
 				System.Windows.Forms.MessageBox.Show("Please use correct field names! System error message:" + strErr,"Error on Merge field");
+				// OK's own dialog result would otherwise close a modal dialog.
+				DialogResult = System.Windows.Forms.DialogResult.None;
 			}
 					
 		}
@@ -746,27 +748,38 @@ namespace MailMergePRO
 		}
 
 		/// <summary>
-		/// Reads the body either over HTTP or from a local file, using UTF-7 in both cases.
+		/// Reads the body either over HTTP or from a local file, using UTF-7 in both cases. A body
+		/// that cannot be read is reported and left empty.
 		/// </summary>
 		private string GetBody(string spath)
 		{			
-			spath = spath.Replace("(","").Replace(")","");
+			// Only the parentheses that the label puts around the path come off, so a folder name
+			// such as "Program Files (x86)" stays whole.
+			spath = spath.Substring(1, spath.Length - 2);
 			
 			System.IO.StreamReader SR;
-			if(spath.ToLower().IndexOf("http://") > -1)
-			{
-				System.Net.HttpWebRequest wr = (System.Net.HttpWebRequest)System.Net.WebRequest.Create(spath);
-				System.Net.HttpWebResponse wra = (System.Net.HttpWebResponse)wr.GetResponse();
-				SR = new System.IO.StreamReader(wra.GetResponseStream(),System.Text.Encoding.UTF7);
-			}
-			else
-			{
-				SR = new System.IO.StreamReader(spath,System.Text.Encoding.UTF7);
-			}
-
 			string s = String.Empty;
+			try
+			{
+				if(spath.ToLower().IndexOf("http://") > -1)
+				{
+					System.Net.HttpWebRequest wr = (System.Net.HttpWebRequest)System.Net.WebRequest.Create(spath);
+					System.Net.HttpWebResponse wra = (System.Net.HttpWebResponse)wr.GetResponse();
+					SR = new System.IO.StreamReader(wra.GetResponseStream(),System.Text.Encoding.UTF7);
+				}
+				else
+				{
+					SR = new System.IO.StreamReader(spath,System.Text.Encoding.UTF7);
+				}
 
-			s = SR.ReadToEnd();
+				s = SR.ReadToEnd();
+				// Closing the reader also closes the file or the web response under it.
+				SR.Close();
+			}
+			catch(Exception ex)
+			{
+				System.Windows.Forms.MessageBox.Show("The newsletter (" + spath + ") cannot be read. System error message:" + ex.Message,"Error on Newsletter");
+			}
 
 			return s;
 		}

@@ -160,9 +160,15 @@ namespace MailMergePRO
 			StreamReader ErrTr = new StreamReader(ErrFs);
 			DataSet myDataSet = new DataSet("ErrorLog");
 			// The file must exist: opening the stream throws before the try below if the error log
-			// is missing.
-			myDataSet.ReadXml(ErrTr);
-			ErrFs.Close();
+			// is missing. A log that is not valid XML throws too, after the file is closed.
+			try
+			{
+				myDataSet.ReadXml(ErrTr);
+			}
+			finally
+			{
+				ErrFs.Close();
+			}
 
 			//Try connecting the Datagrid to the xml dataset
 			try

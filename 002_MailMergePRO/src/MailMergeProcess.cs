@@ -255,8 +255,8 @@ namespace MailMergePRO
             /// <summary>
             /// Runs one whole merge: picks the status log, decides where to resume, walks every row
             /// of the table or query, sends one mail per row, then stores the results for the
-            /// finish step. Returns false when the user declines the resume prompt or presses Stop;
-            /// the caller then stays on this step.
+            /// finish step. Returns false when the user declines the resume prompt, presses Stop or
+            /// a row cannot be read or merged; the caller then stays on this step.
             /// </summary>
             private bool process()
             {
@@ -320,7 +320,7 @@ namespace MailMergePRO
                 {//current
                     // Remaining count for the prompt, for example total 200 with 150 sent gives
                     // 50.
-                    intTotalNumberofEmail = Convert.ToInt16(strArrayLog[1]) - Convert.ToInt16(strArrayLog[2]);
+                    intTotalNumberofEmail = Convert.ToInt32(strArrayLog[1]) - Convert.ToInt32(strArrayLog[2]);
                 }
 
                 //Email address in Log File end
@@ -338,7 +338,7 @@ namespace MailMergePRO
                         {//Something sent
                             if (MessageBox.Show("The last sending process has been stopped and \nonly " + strArrayLog[2] + " emails were sent at " + strArrayLog[3] + strTotalEmailText + "\n\nDo you want to send to the remaining " + intTotalNumberofEmail + " email addresses?", "CYVETO Email Merge PRO!", MessageBoxButtons.YesNo, MessageBoxIcon.Information) == DialogResult.Yes)
                             {
-                                intCurrentCount = Convert.ToInt16(strArrayLog[2]);
+                                intCurrentCount = Convert.ToInt32(strArrayLog[2]);
                             }
                             else
                             {
@@ -346,7 +346,7 @@ namespace MailMergePRO
                                 // intCurrentCount at 0 and starts over.
                                 if (MessageBox.Show("You have selected to start from the beginning. Are you sure you want to go ahead?", "CYVETO Email Merge PRO!", MessageBoxButtons.YesNo, MessageBoxIcon.Information) == DialogResult.No)
                                 {
-                                    intCurrentCount = Convert.ToInt16(strArrayLog[2]);
+                                    intCurrentCount = Convert.ToInt32(strArrayLog[2]);
                                 }
                             }
                         }
@@ -359,13 +359,13 @@ namespace MailMergePRO
                     {//User cancelled the process
                         if (MessageBox.Show("The last sending process has been canceled by user and \nonly " + strArrayLog[2] + " emails were sent at " + strArrayLog[3] + strTotalEmailText + "\n\nDo you want to send to the remaining " + intTotalNumberofEmail + " email addresses?", "CYVETO Email Merge PRO!", MessageBoxButtons.YesNo, MessageBoxIcon.Information) == DialogResult.Yes)
                         {
-                            intCurrentCount = Convert.ToInt16(strArrayLog[2]);
+                            intCurrentCount = Convert.ToInt32(strArrayLog[2]);
                         }
                         else
                         {
                             if (MessageBox.Show("You have selected to start from the beginning. Are you sure you want to go ahead?", "CYVETO Email Merge PRO!", MessageBoxButtons.YesNo, MessageBoxIcon.Information) == DialogResult.No)
                             {
-                                intCurrentCount = Convert.ToInt16(strArrayLog[2]);
+                                intCurrentCount = Convert.ToInt32(strArrayLog[2]);
                             }
                         }
                     }
@@ -463,6 +463,7 @@ namespace MailMergePRO
                                     if (boolExitWhile)
                                     {
                                         boolExitWhile = false;
+                                        oleDBConnection.Close();
                                         return bResult;
                                     }
                                     lblSending.Text = "Sending to ";
@@ -483,8 +484,7 @@ namespace MailMergePRO
                                         {
                                             strT1 = strSelectToNoBracketsArray[i];
                                             // dr[strT1] throws for a token with no matching
-                                            // column. The outer catch then ends the whole loop,
-                                            // not just this row.
+                                            // column. The outer catch then stops the run.
                                             strMergeString = strMergeString.Replace(strSelectToArray[i], dr[strT1].ToString());
                                         }
                                     }
@@ -522,11 +522,15 @@ namespace MailMergePRO
                          }
                       }//start
                   }
-                  catch
+                  catch (Exception ex)
                   {//error
-                        // Any read or merge exception ends the loop and records only the address
-                        // last shown.
+                        // Any read or merge exception stops the run as Stop does: the status log
+                        // stays unfinished, so the next Start offers to send the rest.
                         strErrorEmails += lblEmail.Text + ";";
+                        oleDBConnection.Close();
+                        MessageBox.Show("The sending process has been stopped at " + lblEmail.Text + ". System error message: " + ex.Message, "CYVETO Email Merge PRO!", MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                        btnStop.Text = "Start";
+                        return bResult;
                  }//error
 
                    oleDBConnection.Close();
@@ -557,6 +561,7 @@ namespace MailMergePRO
                                     if (boolExitWhile)
                                     {//Return to normal
                                         boolExitWhile = false;
+                                        oleDBConnection.Close();
                                         return bResult;
                                     }
                                     lblSending.Text = "Sending to ";
@@ -604,9 +609,13 @@ namespace MailMergePRO
                             }
                         }//start
                     }
-                    catch
+                    catch (Exception ex)
                     {//SQL Error
                         strErrorEmails += lblEmail.Text + "; ";
+                        oleDBConnection.Close();
+                        MessageBox.Show("The sending process has been stopped at " + lblEmail.Text + ". System error message: " + ex.Message, "CYVETO Email Merge PRO!", MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                        btnStop.Text = "Start";
+                        return bResult;
                     }//SQL Error
 
                     oleDBConnection.Close();
@@ -622,8 +631,7 @@ namespace MailMergePRO
                 {
                     intTestEmail=intCountSentEmails;
                 }
-                // "Completed" is written even when the loop ended through the catch, so such a run
-                // is not offered for resume.
+                // Only a run that went through every row gets here and is marked "Completed".
                 clsEmailLogWriter.UpdateStatusXML("Completed", intTotalCount.ToString(), strResumeStatusMessage, strNewFileName);
 
                 // The summary compares successful sends with the full total. In resume mode that
@@ -645,6 +653,9 @@ namespace MailMergePRO
                     if (intTestEmail > 0)
                     {
                         strMessage = intTestEmail.ToString() + " additional emails sent successfully . Total number of emails sent " + intTotalCount.ToString() + "";
+                        // The failed addresses of this session, each followed by ";".
+                        if (strErrorEmails != "")
+                            strMessage = intTestEmail.ToString() + " additional emails sent successfully . But " + Convert.ToString(strErrorEmails.Split(';').Length - 1) + " emails not sent.";
                     }
                     else
                     {
@@ -734,7 +745,8 @@ namespace MailMergePRO
                     //Setup Attachments
                     if (strAttachFilePath != "")
                         foreach (string strAttachFile in strAttachFilePath.Split(';'))
-                            objMailMessage.Attachments.Add(new MailAttachment(strAttachFile));
+                            if (strAttachFile.Trim() != "")
+                                objMailMessage.Attachments.Add(new MailAttachment(strAttachFile.Trim()));
 
                     // SmtpServer is static and is set again before every send, so a changed
                     // setting applies to the next mail.
@@ -767,7 +779,7 @@ namespace MailMergePRO
                         HttpWebResponse httpRes;
                         httpReq = (HttpWebRequest)WebRequest.Create(strFilePath);
                         httpRes = (HttpWebResponse)httpReq.GetResponse();
-                        streamReader = new StreamReader(httpRes.GetResponseStream(), System.Text.Encoding.ASCII);
+                        streamReader = new StreamReader(httpRes.GetResponseStream(), System.Text.Encoding.UTF8);
                     }
                     else
                     {
@@ -775,6 +787,8 @@ namespace MailMergePRO
                     }
                     string strBody = string.Empty;
                     strBody = streamReader.ReadToEnd();
+                    // Closing the reader also closes the file or the web response under it.
+                    streamReader.Close();
                     return strBody;
                 }
             }
@@ -842,7 +856,7 @@ namespace MailMergePRO
                     // which is 2 minutes 0 seconds.
                     double intSecSend = double.Parse(((WizardHostForm)this.MdiParent).GetData("TotalCount").ToString()) / 5;
                     string strMinSend = Convert.ToString((short)(intSecSend / 60));
-                    string strSecSend = Convert.ToString((short)System.Math.IEEERemainder(intSecSend, 60));
+                    string strSecSend = Convert.ToString((short)(intSecSend % 60));
                     string strValidateSubject = string.Empty;
                     // Warns when the subject still contains "test" in any case.
                     if (clsSettings.GetHashValue("EmailSubject").ToLower().IndexOf("test", 0) != -1)

@@ -374,11 +374,11 @@ namespace MailMergePRO
 				{
 					intLoopCounter++;
 					ListViewItem lvItem;
-					// A single column means email-only mode, so the cell is read by the requested
-					// field name.
+					// A single column is read by its name: the email field, or a table's only
+					// column when "*" was asked for.
 					if (aylColumnNames.Count == 1) 
 					{
-						lvItem = new ListViewItem(reader[strFieldNames].ToString());
+						lvItem = new ListViewItem(reader[aylColumnNames[0].ToString()].ToString());
 					}
 					else 
 					{
@@ -394,6 +394,10 @@ namespace MailMergePRO
 			catch (OleDbException ex)
 			{
 				System.Windows.Forms.MessageBox.Show(ex.Message);
+			}
+			finally 
+			{
+				conOleDbConnection.Close();
 			}
 		}
 
@@ -425,7 +429,7 @@ namespace MailMergePRO
 					ListViewItem lvItem;
 					if (aylColumnNames.Count == 1) 
 					{
-						lvItem = new ListViewItem(sqlreader[strFieldNames].ToString());
+						lvItem = new ListViewItem(sqlreader[aylColumnNames[0].ToString()].ToString());
 					}
 					else 
 					{

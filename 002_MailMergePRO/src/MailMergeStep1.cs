@@ -210,6 +210,7 @@ namespace MailMergePRO
 				// SelectedLog is read after the dialog closes, whether or not the user picked a
 				// file, so an empty value clears the text box.
 				txtLogFile.Text = frmPrevLog.SelectedLog;
+				frmPrevLog.Dispose();
 				if(txtLogFile.Text.Trim().Length > 0)
 				{
 					MessageBox.Show("It is not recommended you use old log files to resume if you have made changes on the database.", "CYVETO Email Merge PRO - Resume", MessageBoxButtons.OK, MessageBoxIcon.Information);

@@ -442,20 +442,24 @@ namespace MailMergePRO
          //PART2 - SRORE SETTINGS INTO XML - PERSONAL DETAILS
          try
          {
-            //step 3 stuff!
-            clsSettings.UpdateSettingsIntoXML( "MailServer", txtMailServer.Text.ToString( ), Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml" );
-            clsSettings.UpdateSettingsIntoXML( "EmailFrom", ddlEmailFrom.Text, Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml" );
-            clsSettings.UpdateSettingsIntoXML( "EmailSubject", txtEmailSubject.Text.ToString( ), Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml" );
-            clsSettings.UpdateSettingsIntoXML( "EmailAttach", txtMailAttachment.Text.ToString( ), Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml" );
-            clsSettings.UpdateSettingsIntoXML( "EmailHTMLFormat", rdHTML.Checked.ToString( ), Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml" );
+            //step 3 stuff! Failed writes are shown together below.
+            String err = clsSettings.UpdateSettingsIntoXML( "MailServer", txtMailServer.Text.ToString( ), Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml" );
+            err += clsSettings.UpdateSettingsIntoXML( "EmailFrom", ddlEmailFrom.Text, Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml" );
+            err += clsSettings.UpdateSettingsIntoXML( "EmailSubject", txtEmailSubject.Text.ToString( ), Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml" );
+            err += clsSettings.UpdateSettingsIntoXML( "EmailAttach", txtMailAttachment.Text.ToString( ), Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml" );
+            err += clsSettings.UpdateSettingsIntoXML( "EmailHTMLFormat", rdHTML.Checked.ToString( ), Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml" );
             // RepliesTo is written only when it is ticked and non-empty. Unticking never clears an
             // earlier stored value.
             if (chkReplies.Checked)
             {
                if (ddlRepliesTo.Text != "")
                {
-                  clsSettings.UpdateSettingsIntoXML( "RepliesTo", ddlRepliesTo.Text, Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml" );
+                  err += clsSettings.UpdateSettingsIntoXML( "RepliesTo", ddlRepliesTo.Text, Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml" );
                }
+            }
+            if (err != "")
+            {
+               MessageBox.Show( err, "Error on saving xml", MessageBoxButtons.OK, MessageBoxIcon.Stop );
             }
 
          }
@@ -644,8 +648,8 @@ namespace MailMergePRO
          try
          {
             // Only a TCP connection to port 25 is tried. Success means something accepted a
-            // connection there, with no SMTP exchange. The client is not closed here.
-            new System.Net.Sockets.TcpClient( txtMailServer.Text, 25 );
+            // connection there, with no SMTP exchange. The client is closed at once.
+            new System.Net.Sockets.TcpClient( txtMailServer.Text, 25 ).Close( );
             return true;
          }
          catch ( Exception ex )
@@ -706,15 +710,18 @@ namespace MailMergePRO
       private void ddlRepliesTo_Leave( object sender, System.EventArgs e )
       {
          // This runs every time focus leaves the box, so whatever is typed is saved into that
-         // address file. A repeat (ignoring case) is only rewritten, not added again.
-         AddNew( "Emails", ddlRepliesTo.Text, @"\CYVETOEmailMergePRO_EmailRepliesSentTo.xml" );
+         // address file. A repeat (ignoring case) is only rewritten, not added again; an empty box
+         // saves nothing.
+         if (ddlRepliesTo.Text != "")
+            AddNew( "Emails", ddlRepliesTo.Text, @"\CYVETOEmailMergePRO_EmailRepliesSentTo.xml" );
       }
 
       private void ddlEmailFrom_Leave( object sender, System.EventArgs e )
       {
          // This saves the typed sender into the address file when focus leaves, so it appears in
-         // the list next time.
-         AddNew( "Emails", ddlEmailFrom.Text, @"\CYVETOEmailMergePRO_EmailFrom.xml" );
+         // the list next time. An empty box saves nothing.
+         if (ddlEmailFrom.Text != "")
+            AddNew( "Emails", ddlEmailFrom.Text, @"\CYVETOEmailMergePRO_EmailFrom.xml" );
       }
 
       private bool AddNew( string AttributePath, string strValue, string strXMLEmailPath )

@@ -323,9 +323,8 @@ namespace MailMergePRO
 
                 System.Data.DataTable myTable;
                 // Restrictions are catalog, schema, table, column; only the table slot is filled.
-                // If no table is selected, SelectedItem is null, and the exception is caught and
-                // shown below.
-                myTable = myOleDbConnection.GetOleDbSchemaTable(System.Data.OleDb.OleDbSchemaGuid.Columns, new object[] { null, null, cboTable.SelectedItem.ToString(), null }); //column
+                // As in getFieldListSQL, no selected table gives an empty name and no columns.
+                myTable = myOleDbConnection.GetOleDbSchemaTable(System.Data.OleDb.OleDbSchemaGuid.Columns, new object[] { null, null, Convert.ToString(cboTable.SelectedItem), null }); //column
 
                 foreach (System.Data.DataRow myRows in myTable.Rows)
                 {
@@ -402,13 +401,15 @@ namespace MailMergePRO
             if (ValidateStepChecks() == false)
                 return false;
 
+            // The messages of failed writes; UpdateSettingsIntoXML returns them rather than throwing.
+            string err = "";
             if (rdbtnSQL.Checked)
             {
                 try
                 {
                     // The query is stored upper-cased, so any quoted literals in it are
                     // upper-cased too.
-                    clsSettings.UpdateSettingsIntoXML("SQL", (txtSQL.Text).ToUpper(), Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml");
+                    err += clsSettings.UpdateSettingsIntoXML("SQL", (txtSQL.Text).ToUpper(), Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml");
 
                 }
                 catch (Exception exc)
@@ -421,8 +422,8 @@ namespace MailMergePRO
             {
                 try
                 {
-                    clsSettings.UpdateSettingsIntoXML("EmailTableName", cboTable.Text, Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml");
-                    clsSettings.UpdateSettingsIntoXML("EmailTableField_Email", cboEmailField.Text, Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml");
+                    err += clsSettings.UpdateSettingsIntoXML("EmailTableName", cboTable.Text, Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml");
+                    err += clsSettings.UpdateSettingsIntoXML("EmailTableField_Email", cboEmailField.Text, Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml");
                 }
                 catch (Exception exc)
                 {
@@ -435,8 +436,8 @@ namespace MailMergePRO
             {
                 // The connection string and the mode are saved in both modes, after the
                 // mode-specific values.
-                clsSettings.UpdateSettingsIntoXML("EmailDatabase", txtConnectionString.Text, Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml");
-                clsSettings.UpdateSettingsIntoXML("SelectTable", rdbtnSelect.Checked.ToString(), Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml");
+                err += clsSettings.UpdateSettingsIntoXML("EmailDatabase", txtConnectionString.Text, Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml");
+                err += clsSettings.UpdateSettingsIntoXML("SelectTable", rdbtnSelect.Checked.ToString(), Application.StartupPath + "\\CYVETOEmailMergePRO_Settings.xml");
 
 
             }
@@ -445,8 +446,13 @@ namespace MailMergePRO
                 MessageBox.Show("Error -" + exc.Message, clsMailMergeFunctions.strAppName,
                     MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
             }
-            // Only a validation failure returns false. Errors while writing settings are shown,
-            // but the step still reports success.
+            // A validation failure or a failed write returns false, so the wizard stays here.
+            if (err != "")
+            {
+                MessageBox.Show("Error -" + err, clsMailMergeFunctions.strAppName,
+                    MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                return false;
+            }
             return true;
         }
 

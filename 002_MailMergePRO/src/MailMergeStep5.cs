@@ -371,9 +371,9 @@ namespace MailMergePRO
 			}
 			catch(Exception ex)
 			{
-				// Errors from the JET engine are treated as a missing table or query. Every other
-				// error is reported as missing XML settings files.
-				if (ex.Source == "Microsoft JET Database Engine"  || ex.Source.IndexOf("Invalid object name") > 0)
+				// Errors from the JET engine, and SQL Server's "Invalid object name", are treated as a
+				// missing table or query. Every other error is reported as missing XML settings files.
+				if (ex.Source == "Microsoft JET Database Engine"  || ex.Message.IndexOf("Invalid object name") > -1)
 				{
 					MessageBox.Show("Error finding the input table or query. Please select it again in previous form.  \n  Error details: "+ ex.Message + ex.Source,"CYVETO Email Merge PRO!",MessageBoxButtons.OK,MessageBoxIcon.Warning);
 				}
@@ -484,11 +484,14 @@ namespace MailMergePRO
 		/// </summary>
 		private void lblWarning_Paint(object sender, System.Windows.Forms.PaintEventArgs e)
 		{
-			Pen p = new Pen(new SolidBrush(System.Drawing.Color.DarkGray),1);
+			SolidBrush b = new SolidBrush(System.Drawing.Color.DarkGray);
+			Pen p = new Pen(b,1);
 			e.Graphics.DrawLine(p,0,0,lblWarning.Size.Width-1,0);
 			e.Graphics.DrawLine(p,0,0,0,lblWarning.Size.Height-1);			
 			e.Graphics.DrawLine(p,lblWarning.Size.Width-1,0,lblWarning.Size.Width-1,lblWarning.Size.Height-1);				
 			e.Graphics.DrawLine(p,0,lblWarning.Size.Height-1,lblWarning.Size.Width-1,lblWarning.Size.Height-1);				
+			p.Dispose();
+			b.Dispose();
 		}
 
 		private void btnMerge_Click(object sender, System.EventArgs e)
@@ -496,8 +499,9 @@ namespace MailMergePRO
 
 			try
 			{	
-				// One merge form is created and then reused, so later clicks only show it again.
-				if(frm==null)
+				// One merge form is created and then reused, so later clicks only show it again. Closing
+				// it disposes it, and the next click makes a new one.
+				if(frm==null || frm.IsDisposed)
 				{
 					frm = new MailMergeMerge();	
 				}

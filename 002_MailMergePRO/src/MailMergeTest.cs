@@ -210,12 +210,20 @@ namespace MailMergePRO
 				return;
 
 			// The sender, subject, format, attachments and body all come from the stored settings.
-			// Only the recipient comes from this form. Convert.ToBoolean throws if EmailHTMLFormat
-			// is not "True" or "False" in some casing.
-			if(Send_Email(GetBody(),clsSettings.GetHashValue("EmailFrom"),clsSettings.GetHashValue("EmailSubject"),
-				Convert.ToBoolean(clsSettings.GetHashValue("EmailHTMLFormat")),clsSettings.GetHashValue("EmailAttach")))
+			// Only the recipient comes from this form. A body that cannot be read, or an
+			// EmailHTMLFormat that is not "True" or "False" in some casing, is reported as a send
+			// failure.
+			try
 			{
-				MessageBox.Show("The email has been successfully sent to " + txtEmailAddress.Text,"CYVETO Email Merge PRO!",MessageBoxButtons.OK,MessageBoxIcon.Information);
+				if(Send_Email(GetBody(),clsSettings.GetHashValue("EmailFrom"),clsSettings.GetHashValue("EmailSubject"),
+					Convert.ToBoolean(clsSettings.GetHashValue("EmailHTMLFormat")),clsSettings.GetHashValue("EmailAttach")))
+				{
+					MessageBox.Show("The email has been successfully sent to " + txtEmailAddress.Text,"CYVETO Email Merge PRO!",MessageBoxButtons.OK,MessageBoxIcon.Information);
+				}
+			}
+			catch (Exception ex)
+			{
+				MessageBox.Show("The email has not been sent.  Error message: " + ex.Message,"CYVETO Email Merge PRO!",MessageBoxButtons.OK,MessageBoxIcon.Information);
 			}
 		}
 
@@ -255,9 +263,8 @@ namespace MailMergePRO
 				//instance a httpwebrequest according to the url
 				HttpWebRequest httpWebRequest1 = (HttpWebRequest) WebRequest.Create(myBody);
 				HttpWebResponse httpWebResponse1 = (HttpWebResponse) httpWebRequest1.GetResponse();
-				// The response is decoded as ASCII, so non-ASCII characters in the page do not
-				// come through as written.
-				objReader = new StreamReader(httpWebResponse1.GetResponseStream(), System.Text.Encoding.ASCII);
+				// The page is read as UTF-8, as File.OpenText reads a file below.
+				objReader = new StreamReader(httpWebResponse1.GetResponseStream(), System.Text.Encoding.UTF8);
 			}
 			else
 			{
@@ -267,10 +274,16 @@ namespace MailMergePRO
 
 			//String content of the newsletter
 			string sBody = string.Empty;			
-			// Exceptions from reading or fetching the body are not caught here or in
-			// btnSend_Click.
-			sBody = objReader.ReadToEnd();
-			objReader.Close();
+			// Exceptions from reading or fetching the body reach btnSend_Click; the reader, and the
+			// response under it, are closed either way.
+			try
+			{
+				sBody = objReader.ReadToEnd();
+			}
+			finally
+			{
+				objReader.Close();
+			}
 			return sBody;
 		}
 
@@ -325,7 +338,9 @@ namespace MailMergePRO
 						sAttachments = txtAttachFilePath.Split(splitter);
 						for(int i=0;i<sAttachments.Length;++i)
 						{                
-							Mmessage.Attachments.Add ( new MailAttachment(sAttachments[i].ToString()));
+							// An empty entry, as after a trailing ";", attaches nothing.
+							if(sAttachments[i].Trim() != "")
+								Mmessage.Attachments.Add ( new MailAttachment(sAttachments[i].Trim()));
 						}
 					}
 

@@ -606,7 +606,8 @@ namespace MailMergePRO
 				fs.SetLength(0);
 				System.IO.StreamWriter sw = new System.IO.StreamWriter(fs);
 				sw.Write(Convert.ToString(this.GetData("Environment")));
-				sw.Close();
+				// Flushed, not closed: closing the writer would close fs before the lines below.
+				sw.Flush();
 
 				fs.Flush();
 				fs.Close();

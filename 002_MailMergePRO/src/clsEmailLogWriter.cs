@@ -23,8 +23,14 @@ namespace MailMergePRO
 				xmltxtreader.XmlResolver = null;
 				xmltxtreader.WhitespaceHandling = WhitespaceHandling.None;
 				XmlDocument xmldocument = new XmlDocument(); 
-				xmldocument.Load(xmltxtreader);
-				xmltxtreader.Close();
+				try
+				{
+					xmldocument.Load(xmltxtreader);
+				}
+				finally
+				{
+					xmltxtreader.Close();
+				}
 				
 				// Get XML Nodes
 				XmlNode xmlnode=xmldocument.FirstChild;
@@ -92,8 +98,14 @@ namespace MailMergePRO
 			xmltxtreader.XmlResolver = null;
 			xmltxtreader.WhitespaceHandling = WhitespaceHandling.None;
 			XmlDocument xmldocument = new XmlDocument(); 
-			xmldocument.Load(xmltxtreader);
-			xmltxtreader.Close();
+			try
+			{
+				xmldocument.Load(xmltxtreader);
+			}
+			finally
+			{
+				xmltxtreader.Close();
+			}
 
 			//Split the paths using /
 			String[] AttributePathArr=strErrorDesc.Split(new Char[] {'/'});
@@ -189,11 +201,16 @@ namespace MailMergePRO
 			try
 			{
 				xmldocument.Load(xmltxtreader);
-				xmltxtreader.Close();
 			}
 			catch(Exception err)
 			{
+				// A log that cannot be read is left as it is; the message goes back to the caller.
 				Console.WriteLine(err.Message);
+				return err.Message;
+			}
+			finally
+			{
+				xmltxtreader.Close();
 			}
 			
 				
@@ -257,8 +274,14 @@ namespace MailMergePRO
 				xmltxtreader.WhitespaceHandling = WhitespaceHandling.None;
 
 				XmlDocument xmldocument = new XmlDocument(); 
-				xmldocument.Load(xmltxtreader);
-				xmltxtreader.Close();
+				try
+				{
+					xmldocument.Load(xmltxtreader);
+				}
+				finally
+				{
+					xmltxtreader.Close();
+				}
 
 				// Get child node
 				XmlNode xmlnode=xmldocument.DocumentElement;
@@ -281,6 +304,10 @@ namespace MailMergePRO
 					XmlAttribute xmlTotalValue=xmldocument.CreateAttribute("TotalCount");
 					xmlTotalValue.Value="";
 					xmlnode.Attributes.Append(xmlTotalValue);
+					// Resumed, read last below
+					XmlAttribute xmlResumed=xmldocument.CreateAttribute("Resumed");
+					xmlResumed.Value="";
+					xmlnode.Attributes.Append(xmlResumed);
 					xmldocument.Save(strXMLPath);
 					result = "Completed,";
 				}

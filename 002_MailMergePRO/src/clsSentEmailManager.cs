@@ -25,8 +25,14 @@ namespace MailMergePRO
                 xmltxtreader.WhitespaceHandling = WhitespaceHandling.None;
                 // Doc
                 XmlDocument xmldoc = new XmlDocument();
-                xmldoc.Load(xmltxtreader);
-                xmltxtreader.Close();
+                try
+                {
+                    xmldoc.Load(xmltxtreader);
+                }
+                finally
+                {
+                    xmltxtreader.Close();
+                }
 
                 // Document Element
                 XmlNode xmlnode = xmldoc.DocumentElement;

@@ -32,8 +32,14 @@ namespace MailMergePRO
 				
 				// Doc
 				XmlDocument xmldoc = new XmlDocument();
-				xmldoc.Load(xmltxtreader);
-				xmltxtreader.Close();
+				try
+				{
+					xmldoc.Load(xmltxtreader);
+				}
+				finally
+				{
+					xmltxtreader.Close();
+				}
 
 				// Document Element
 				XmlNode xmlnode = xmldoc.DocumentElement;
@@ -41,7 +47,7 @@ namespace MailMergePRO
 				if (xmlnode.HasChildNodes)
 				{
 					// Each child element of the root becomes one key; a duplicate element name
-					// makes Add throw, the catch swallows it and loading stops there.
+					// makes Add throw, and loading stops there with the message below.
 					for (int i=0;i<=xmlnode.ChildNodes.Count -1;i++)
 					{
 						// Add XML node name and innertest to hash 
@@ -52,6 +58,8 @@ namespace MailMergePRO
             catch (Exception ex)
 			{
 				Console.WriteLine (ex.Message); 
+				// The pages read every setting from the hash, so the user is told it is incomplete.
+				MessageBox.Show(ex.Message, "Error on loading xml", MessageBoxButtons.OK, MessageBoxIcon.Stop);
 			}
 		}
 		//Read from hashtable
@@ -128,6 +136,7 @@ namespace MailMergePRO
 					try
 					{
 						myCommand.ExecuteScalar();
+						myConnection.Close();
 						
 						result = "1";
 						return result;
@@ -142,6 +151,7 @@ namespace MailMergePRO
 				}
 				else  // No Fields
 				{
+					myConnection.Close();
 					return result;
 				}
 
@@ -163,6 +173,7 @@ namespace MailMergePRO
 					try
 					{
 						myCommand.ExecuteScalar();
+						myConnection.Close();
 						result = "1";
 						return result;
 
@@ -178,6 +189,7 @@ namespace MailMergePRO
 				}
 				else
 				{
+					myConnection.Close();
 					return result;
 				}
 
@@ -224,8 +236,14 @@ namespace MailMergePRO
 				myConnection.Open();
 
 				OleDbCommand myCommand = new OleDbCommand(sql, myConnection);
-				result=myCommand.ExecuteScalar().ToString();
-				myConnection.Close();
+				try
+				{
+					result=myCommand.ExecuteScalar().ToString();
+				}
+				finally
+				{
+					myConnection.Close();
+				}
 			}
 			else if (strDB.ToLower().IndexOf("sql") > 0)
 			{
@@ -235,8 +253,14 @@ namespace MailMergePRO
 
 				System.Data.SqlClient.SqlCommand myCommand = new System.Data.SqlClient.SqlCommand(sql, myConnection);
 				
-				result=myCommand.ExecuteScalar().ToString();
-				myConnection.Close();
+				try
+				{
+					result=myCommand.ExecuteScalar().ToString();
+				}
+				finally
+				{
+					myConnection.Close();
+				}
 			}
 
 			return result;
@@ -362,13 +386,14 @@ namespace MailMergePRO
 
 			try
 			{
-				// A failed load leaves the document empty, so DocumentElement is null and
-				// HasChildNodes throws.
+				// A failed load is passed on to the caller with its own message, after the file is
+				// closed.
 				objDoc.Load(objReader);
 			}
 			catch
 			{
-
+				objReader.Close();
+				throw;
 			}
 			objReader.Close();
 			

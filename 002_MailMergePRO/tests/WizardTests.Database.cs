@@ -90,6 +90,14 @@ namespace MailMergePRO.Tests
 				host.GotoNextPage();
 				Assert.Equal("3", Ctl<Label>(Page(host), "lblCount").Text);
 
+				// The Merge dialog, closed by the user, opens again on the next click.
+				Call(Page(host), "btnMerge_Click");
+				Ctl<Form>(Page(host), "frm").Close();
+				Call(Page(host), "btnMerge_Click");
+				Assert.True(Ctl<Form>(Page(host), "frm").Visible);
+				Ctl<Form>(Page(host), "frm").Close();
+				Assert.Empty(messages);
+
 				host.GotoPreviousPage();
 				Ctl<RadioButton>(Page(host), "rdbtnSQL").Checked = true;
 				TextBox sql = Ctl<TextBox>(Page(host), "txtSQL");
@@ -123,6 +131,19 @@ namespace MailMergePRO.Tests
 			Assert.StartsWith("Please use correct field names!", messages[0]);
 			Assert.Contains("Nickname", messages[0]);
 			Assert.Equal("Successfull!", messages[1]);
+
+			// The newsletter is read from a folder whose name has parentheses; a missing one is
+			// reported and the dialog still opens.
+			string folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "mailmerge (x86)")).FullName;
+			File.WriteAllText(Path.Combine(folder, "news.htm"), "<p>Hi</p>");
+			clsMailMergeFunctions.sMessageBody = "";
+			foreach (string news in new[] { "news.htm", "missing.htm" })
+			{
+				Save("Newsletter", Path.Combine(folder, news));
+				using (MailMergeMerge merge = new MailMergeMerge())
+					Assert.Equal(news == "news.htm" ? "<p>Hi</p>" : "", Ctl<TextBox>(merge, "txtBody").Text);
+			}
+			Assert.StartsWith("The newsletter (" + Path.Combine(folder, "missing.htm") + ") cannot be read.", messages.Last());
 		}
 	}
 }

@@ -2,6 +2,8 @@ using System;
 using System.Data.SqlClient;
 using System.IO;
 using System.Linq;
+using System.Net;
+using System.Text;
 using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
@@ -183,6 +185,34 @@ namespace MailMergePRO.Tests
 		}
 
 		[Fact]
+		public void AFieldTheTableLacksStopsTheRunUnfinished()
+		{
+			using (WizardHostForm host = Prepare("127.0.0.1"))
+			{
+				clsMailMergeFunctions.sMessageBody = "<p>Dear «Nickname»,</p>";
+				SendNow(host);
+				Assert.StartsWith("The sending process has been stopped at amy@example.org.", messages.Single());
+				Assert.Empty(Mails());
+				Assert.Equal("", SentLogOf(0).GetAttribute("Status"));
+				Assert.IsType<MailMergeProcess>(Page(host));
+				Assert.Equal("Start", Ctl<Button>(Page(host), "btnStop").Text);
+			}
+		}
+
+		[Fact]
+		public void ALastRunOfMoreThan32767AddressesIsReadBeforeSending()
+		{
+			Directory.CreateDirectory(SentLog);
+			File.WriteAllText(Path.Combine(SentLog, "2026_1_2_3_4_5.xml"), "<?xml version=\"1.0\"?><SentEmails Status=\"\" TotalCount=\"40000\" Resumed=\"\">" +
+				"<EmailSent Count=\"33000\" TimeSent=\"now\" Sent=\"True\">x@example.org</EmailSent></SentEmails>");
+			using (WizardHostForm host = Prepare("127.0.0.1"))
+			{
+				SendNow(host);
+				Assert.Equal(Rows, Addressees());
+			}
+		}
+
+		[Fact]
 		public void TestEmailReachesTheMailServer()
 		{
 			using (Prepare("127.0.0.1"))
@@ -193,6 +223,29 @@ namespace MailMergePRO.Tests
 				Call(test, "btnSend_Click");
 				Assert.Equal("The email has been successfully sent to tester@example.org", messages.Single());
 				Assert.Equal(new[] { "tester@example.org" }, Addressees());
+
+				// A newsletter page in UTF-8 comes through whole.
+				HttpListener web = new HttpListener();
+				web.Prefixes.Add("http://127.0.0.1:8090/");
+				web.Start();
+				web.BeginGetContext(r =>
+				{
+					HttpListenerContext page = web.EndGetContext(r);
+					byte[] body = Encoding.UTF8.GetBytes("<p>Café</p>");
+					page.Response.OutputStream.Write(body, 0, body.Length);
+					page.Response.Close();
+				}, null);
+				Save("Newsletter", "http://127.0.0.1:8090/news.htm");
+				Call(test, "btnSend_Click");
+				web.Stop();
+				Assert.Equal(2, messages.Count);
+				// The SMTP stand-in prints the mail's bytes: é is UTF-8's C3 A9.
+				Assert.Contains(Mails(), m => m.Contains(@"<p>Caf\xc3\xa9</p>"));
+
+				// A missing newsletter is reported as a failed send.
+				Save("Newsletter", Path.Combine(Path.GetTempPath(), "mailmerge-missing.htm"));
+				Call(test, "btnSend_Click");
+				Assert.StartsWith("The email has not been sent.", messages.Last());
 			}
 		}
 	}

@@ -42,6 +42,7 @@ Public Class AboutDialog
         Dim frm As New frmWizard
         frm.ShowPage(1)
         frm.ShowDialog()
+        frm.Dispose()
     End Sub
 
 End Class

@@ -92,6 +92,7 @@ Partial Friend Class frmWizard
             ' Integer by rounding half to even.
             Dim Graphics As Graphics = Me.CreateGraphics
             Dim ScreenFactor As Double = Graphics.DpiX / 96
+            Graphics.Dispose()
 
             ctlPage = Pages.Item(PageID.ToString)
             With ctlPage
@@ -342,6 +343,7 @@ Partial Friend Class frmWizard
                     ' If connection is not possible show connection form
                     ShowPage(3)
                 End Try
+                MyfrmWorking.Dispose()
             Else
                 ' Other registration methods skip the connection check.
                 ShowPage(4)
