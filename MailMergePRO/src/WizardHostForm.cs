@@ -338,8 +338,8 @@ namespace MailMergePRO
             // The pages read their settings through clsSettings.GetHashValue.
             clsSettings.loadSettingsIntoHash(Application.StartupPath + clsMailMergeFunctions.SETTINGSXMLFILEPATH);
 
-			// The order of adding sets each page's index, so MailMergeData.iWizardPage values and
-			// the hard-coded 0 and 6 in gotoStep1 depend on it.
+			// The order of adding sets each page's index, so the MailMergeData.iWizardPage values
+			// depend on it.
 			aylPages.Add(new MailMergeStep1());
             aylPages.Add(new MailMergeStep2());
             aylPages.Add(new MailMergeStep3());
@@ -414,8 +414,7 @@ namespace MailMergePRO
 			} 
 			else
 			{
-				ArgumentOutOfRangeException ex = new ArgumentOutOfRangeException("intCurrentpage", - 1, "You have tried to move before the first page.");
-				throw ex;
+				throw new ArgumentOutOfRangeException("intCurrentpage", - 1, "You have tried to move before the first page.");
 			}
 
 			if (intCurrentPage == aylPages.Count-1)
@@ -442,8 +441,7 @@ namespace MailMergePRO
 			}
 			else
             {
-				ArgumentOutOfRangeException ex = new ArgumentOutOfRangeException("intCurrentPage", Number, "You have tried to move to a non-existant page.");
-				throw ex;
+				throw new ArgumentOutOfRangeException("intCurrentPage", Number, "You have tried to move to a non-existant page.");
 			}
 		}
 
@@ -587,7 +585,7 @@ namespace MailMergePRO
 			System.IO.StreamReader reader = new System.IO.StreamReader(System.IO.File.Open(FileName, System.IO.FileMode.Open, System.IO.FileAccess.Read));
 			string r = reader.ReadToEnd();
 			reader.Close();
-			this.StoreData("Environment", (object)r);
+			this.StoreData("Environment", r);
 		}
 
 		private void mnuFileSaveReport_Click(object sender, System.EventArgs e)
@@ -645,15 +643,15 @@ namespace MailMergePRO
 
         public void gotoStep1(object sender, System.EventArgs e)
         {
-            // Index 6 is the last of the seven pages added in Load. The index is reset to 0 even
-            // if that page vetoes hiding, so intCurrentPage and the visible page can differ.
-            if ( ((BaseWizardForm)aylPages[6]).AboutToHide(true) )
+            // The index is reset to the first page even if the Finish page vetoes hiding, so
+            // intCurrentPage and the visible page can differ.
+            if ( ((BaseWizardForm)aylPages[(int)MailMergeData.iWizardPage.Finish]).AboutToHide(true) )
 			{
-				((BaseWizardForm)aylPages[6]).Hide();
-                ((BaseWizardForm)aylPages[0]).AboutToShow(true);
-                ((BaseWizardForm)aylPages[0]).Show();
+				((BaseWizardForm)aylPages[(int)MailMergeData.iWizardPage.Finish]).Hide();
+                ((BaseWizardForm)aylPages[(int)MailMergeData.iWizardPage.Wizard]).AboutToShow(true);
+                ((BaseWizardForm)aylPages[(int)MailMergeData.iWizardPage.Wizard]).Show();
 			}
-            intCurrentPage=0;
+            intCurrentPage=(int)MailMergeData.iWizardPage.Wizard;
             btnNext.Enabled = true;
             btnFinish.Enabled = false;
             // Cancel and the update link come back with step 1's usual states.

@@ -10,12 +10,12 @@ namespace MailMergePRO
 		/// Each step multiplies by 1.0595, close to one semitone, so Re is two semitones above Do:
 		/// 32 * 1.0595^2 ≈ 35.9.
 		/// </summary>
-		public static readonly double Re=32 * Math.Pow(1.0595, 2);
-		public static readonly double Mi=32 * Math.Pow(1.0595, 4);
-		public static readonly double Fa=32 * Math.Pow(1.0595, 5);
-		public static readonly double Sol=32 * Math.Pow(1.0595, 7);
-		public static readonly double La=32 * Math.Pow(1.0595, 9);
-		public static readonly double Si=32 * Math.Pow(1.0595, 11);
+		public static readonly double Re=Do * Math.Pow(1.0595, 2);
+		public static readonly double Mi=Do * Math.Pow(1.0595, 4);
+		public static readonly double Fa=Do * Math.Pow(1.0595, 5);
+		public static readonly double Sol=Do * Math.Pow(1.0595, 7);
+		public static readonly double La=Do * Math.Pow(1.0595, 9);
+		public static readonly double Si=Do * Math.Pow(1.0595, 11);
 
 		[DllImport("kernel32.dll")] // uses the Win32API
 		public static extern bool Beep(int freq, int dur);
