@@ -846,13 +846,13 @@ namespace MailMergePRO
 				sFooter = "";				
 			}
 
-			string dbString = clsSettings.m_strBodyText(Convert.ToBoolean(clsSettings.GetHashValue("EmailHTMLFormat")), sHeader,sBody,sFooter);
+			string strBodyText = clsSettings.GetBodyText(Convert.ToBoolean(clsSettings.GetHashValue("EmailHTMLFormat")), sHeader,sBody,sFooter);
 
 			// The file is written and closed before the browser starts, so it reads complete
 			// content.
 			System.IO.StreamWriter SW = new System.IO.StreamWriter(strTempFileName);
 			
-			SW.Write(dbString);
+			SW.Write(strBodyText);
 			SW.Close();
 
 			p.StartInfo = ps;

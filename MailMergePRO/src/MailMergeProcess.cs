@@ -402,7 +402,7 @@ namespace MailMergePRO
                 string strMessageFooter = clsMailMergeFunctions.sMessageFooter;
 
                 //Set Email Body
-                string strMailBody = clsSettings.m_strBodyText(bHTMLFormat, strMessageHeader, strMessageBody, strMessageFooter);
+                string strMailBody = clsSettings.GetBodyText(bHTMLFormat, strMessageHeader, strMessageBody, strMessageFooter);
 
                 string strSelectTo = string.Empty;
                 // Collects each distinct «Field» token once. Lazy matching keeps "«A» x «B»" as
@@ -537,12 +537,12 @@ namespace MailMergePRO
                 }//Access DB Else
                 else if (clsMailMergeFunctions.blSQLDB == true)
                 {//SQL DB
-                    SqlConnection oleDBConnection = new SqlConnection();
+                    SqlConnection sqlConnection = new SqlConnection();
                     // SqlClient does not accept the OLE DB Provider keyword, so it is removed from
                     // the shared connection string.
-                    oleDBConnection.ConnectionString = strDBConnectionString.Replace("Provider=SQLOLEDB.1;", "");
-                    oleDBConnection.Open();
-                    SqlCommand command = new SqlCommand(strSQL, oleDBConnection);
+                    sqlConnection.ConnectionString = strDBConnectionString.Replace("Provider=SQLOLEDB.1;", "");
+                    sqlConnection.Open();
+                    SqlCommand command = new SqlCommand(strSQL, sqlConnection);
                     try
                     {
                         SqlDataReader dr = command.ExecuteReader();
@@ -561,7 +561,7 @@ namespace MailMergePRO
                                     if (boolExitWhile)
                                     {//Return to normal
                                         boolExitWhile = false;
-                                        oleDBConnection.Close();
+                                        sqlConnection.Close();
                                         return bResult;
                                     }
                                     lblSending.Text = "Sending to ";
@@ -612,13 +612,13 @@ namespace MailMergePRO
                     catch (Exception ex)
                     {//SQL Error
                         strErrorEmails += lblEmail.Text + "; ";
-                        oleDBConnection.Close();
+                        sqlConnection.Close();
                         MessageBox.Show("The sending process has been stopped at " + lblEmail.Text + ". System error message: " + ex.Message, "CYVETO Email Merge PRO!", MessageBoxButtons.OK, MessageBoxIcon.Warning);
                         btnStop.Text = "Start";
                         return bResult;
                     }//SQL Error
 
-                    oleDBConnection.Close();
+                    sqlConnection.Close();
                 }//SQL DB
                 else
                 {
@@ -626,10 +626,10 @@ namespace MailMergePRO
                 }
                   // Non-zero only in resume mode, so the summary can describe the mails as
                   // additional ones.
-                  int intTestEmail = 0;
+                  int intAdditionalEmails = 0;
                 if(strResumeLogFileName.Length>0)
                 {
-                    intTestEmail=intCountSentEmails;
+                    intAdditionalEmails=intCountSentEmails;
                 }
                 // Only a run that went through every row gets here and is marked "Completed".
                 clsEmailLogWriter.UpdateStatusXML("Completed", intTotalCount.ToString(), strResumeStatusMessage, strNewFileName);
@@ -638,9 +638,9 @@ namespace MailMergePRO
                 // total includes rows sent earlier.
                 if (intCountSentEmails == intTotalCount)
                 {
-                    if (intTestEmail > 0)
+                    if (intAdditionalEmails > 0)
                     {
-                        strMessage = intTestEmail.ToString() + " additional emails sent successfully . Total number of emails sent " + intTotalCount.ToString() + "";
+                        strMessage = intAdditionalEmails.ToString() + " additional emails sent successfully . Total number of emails sent " + intTotalCount.ToString() + "";
                     }
                     else
                     {
@@ -650,12 +650,12 @@ namespace MailMergePRO
                 else if (intCountSentEmails > 0)
                 {
                     
-                    if (intTestEmail > 0)
+                    if (intAdditionalEmails > 0)
                     {
-                        strMessage = intTestEmail.ToString() + " additional emails sent successfully . Total number of emails sent " + intTotalCount.ToString() + "";
+                        strMessage = intAdditionalEmails.ToString() + " additional emails sent successfully . Total number of emails sent " + intTotalCount.ToString() + "";
                         // The failed addresses of this session, each followed by ";".
                         if (strErrorEmails != "")
-                            strMessage = intTestEmail.ToString() + " additional emails sent successfully . But " + Convert.ToString(strErrorEmails.Split(';').Length - 1) + " emails not sent.";
+                            strMessage = intAdditionalEmails.ToString() + " additional emails sent successfully . But " + Convert.ToString(strErrorEmails.Split(';').Length - 1) + " emails not sent.";
                     }
                     else
                     {
@@ -729,8 +729,7 @@ namespace MailMergePRO
                     objMailMessage.Body = EmailMessage;
 
                     //Setup ReplyTo
-                    string strReplyTo = string.Empty;
-                    strReplyTo = clsSettings.GetHashValue(("RepliesTo"));
+                    string strReplyTo = clsSettings.GetHashValue("RepliesTo");
                     if (strReplyTo != string.Empty)
                     {
                         // The Reply-To header is added only when the setting is non-empty.
@@ -785,8 +784,7 @@ namespace MailMergePRO
                     {
                         streamReader = File.OpenText(strFilePath);
                     }
-                    string strBody = string.Empty;
-                    strBody = streamReader.ReadToEnd();
+                    string strBody = streamReader.ReadToEnd();
                     // Closing the reader also closes the file or the web response under it.
                     streamReader.Close();
                     return strBody;
@@ -854,9 +852,9 @@ namespace MailMergePRO
                     lblResult.Text = "Email Merge engine is sending emails....";
                     // Estimate assumes 5 mails per second, for example 600 addresses gives 120 s,
                     // which is 2 minutes 0 seconds.
-                    double intSecSend = double.Parse(((WizardHostForm)this.MdiParent).GetData("TotalCount").ToString()) / 5;
-                    string strMinSend = Convert.ToString((short)(intSecSend / 60));
-                    string strSecSend = Convert.ToString((short)(intSecSend % 60));
+                    double dblSecSend = double.Parse(((WizardHostForm)this.MdiParent).GetData("TotalCount").ToString()) / 5;
+                    string strMinSend = Convert.ToString((short)(dblSecSend / 60));
+                    string strSecSend = Convert.ToString((short)(dblSecSend % 60));
                     string strValidateSubject = string.Empty;
                     // Warns when the subject still contains "test" in any case.
                     if (clsSettings.GetHashValue("EmailSubject").ToLower().IndexOf("test", 0) != -1)
@@ -869,7 +867,7 @@ namespace MailMergePRO
                     }
                     // The prompt appears only for estimates over 30 s, that is more than 150
                     // addresses.
-                    if (intSecSend > 30)
+                    if (dblSecSend > 30)
                     {
                         if (System.Windows.Forms.MessageBox.Show(strValidateSubject + "              Estimated time: " + strMinSend + " minutes, " + strSecSend + " seconds", "CYVETO Email Merge PRO!", MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.No)
                         {

@@ -334,17 +334,16 @@ namespace MailMergePRO
 			else 
 			{
 				string cmd = "select * from Information_Schema.Columns where Table_Name=@TableName";
-				DataTable columns = new DataTable();
 				// The OLE DB provider keyword is removed because SqlClient rejects a Provider
 				// keyword in its connection string.
 				SqlDataAdapter	thisAdapter = new SqlDataAdapter(cmd, strConnect.Replace("Provider=SQLOLEDB.1;", ""));
 				// A null table name becomes an empty string, which matches no rows and leaves the
 				// view with no columns.
 				thisAdapter.SelectCommand.Parameters.AddWithValue("@TableName", clsSettings.GetHashValue("EmailTableName") ?? string.Empty);
-				DataTable columns1 = new DataTable();
-				thisAdapter.Fill(columns1);
+				DataTable columns = new DataTable();
+				thisAdapter.Fill(columns);
 
-				foreach (System.Data.DataRow row in columns1.Rows)
+				foreach (System.Data.DataRow row in columns.Rows)
 				{
 					lvRecipient.Columns.Add(row["COLUMN_NAME"].ToString(), 100, HorizontalAlignment.Left);
 					aylColumnNames.Add(row["COLUMN_NAME"]);
@@ -368,11 +367,8 @@ namespace MailMergePRO
 				conOleDbConnection.Open();
 				reader = oleDBcommand.ExecuteReader();
 
-				int intLoopCounter = 0;
-
 				while (reader.Read()) 
 				{
-					intLoopCounter++;
 					ListViewItem lvItem;
 					// A single column is read by its name: the email field, or a table's only
 					// column when "*" was asked for.
@@ -413,19 +409,15 @@ namespace MailMergePRO
 			// setting again each time it runs.
 			strConnect = strConnect.Replace("Provider=SQLOLEDB.1;", "");
 			conSqlConnection = new SqlConnection(strConnect);
-			SqlCommand oleDBcommand = new SqlCommand(strSQL, conSqlConnection);
+			SqlCommand sqlCommand = new SqlCommand(strSQL, conSqlConnection);
 			
 			try 
 			{
 				conSqlConnection.Open();
-				sqlreader = oleDBcommand.ExecuteReader();
-
-				int intLoopCounter = 0;
+				sqlreader = sqlCommand.ExecuteReader();
 
 				while (sqlreader.Read()) 
 				{
-					intLoopCounter++;
-
 					ListViewItem lvItem;
 					if (aylColumnNames.Count == 1) 
 					{

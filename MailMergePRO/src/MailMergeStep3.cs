@@ -587,11 +587,11 @@ namespace MailMergePRO
       {
          // The settings dialog comes from a shared accessor, and the path is set on it before each
          // showing. Both "More..." buttons reuse the same instance.
-         MailMergeSettings LPSettings = MailMergeSettings.GetMailMergeSettings;
+         MailMergeSettings settings = MailMergeSettings.GetMailMergeSettings;
          // This file name differs from the one GetEmailAddressXMLForDDL reads. The dialog edits
          // one file while the list is reloaded from the other.
-         LPSettings.sXMLEmailPath = @"\CYVETOEmailMergePRO_EmailFrom.xml";
-         if (LPSettings.ShowDialog( ) == DialogResult.OK)
+         settings.sXMLEmailPath = @"\CYVETOEmailMergePRO_EmailFrom.xml";
+         if (settings.ShowDialog( ) == DialogResult.OK)
          {
             GetEmailAddressXMLForDDL( );
          }
@@ -622,8 +622,8 @@ namespace MailMergePRO
          // Saving runs first because the test dialog is expected to read these stored settings,
          // not the form.
          updateXML( );
-         MailMergeTest LPTest = MailMergeTest.GetMailMergeTest;
-         LPTest.ShowDialog( );
+         MailMergeTest test = MailMergeTest.GetMailMergeTest;
+         test.ShowDialog( );
       }
 
       //test the mail server is valid.
@@ -697,11 +697,11 @@ namespace MailMergePRO
 
       private void btnRepliesSentMore_Click( object sender, System.EventArgs e )
       {
-         MailMergeSettings LPSettings = MailMergeSettings.GetMailMergeSettings;
+         MailMergeSettings settings = MailMergeSettings.GetMailMergeSettings;
          // This file name differs from the one GetEmailAddressXMLForDDL reads for the replies
          // list.
-         LPSettings.sXMLEmailPath = @"\CYVETOEmailMergePRO_EmailRepliesSentTo.xml";
-         if (LPSettings.ShowDialog( ) == DialogResult.OK)
+         settings.sXMLEmailPath = @"\CYVETOEmailMergePRO_EmailRepliesSentTo.xml";
+         if (settings.ShowDialog( ) == DialogResult.OK)
          {
             GetEmailAddressXMLForDDL( );
          }

@@ -111,9 +111,8 @@ namespace MailMergePRO
 			String[] AttributePathArr=strErrorDesc.Split(new Char[] {'/'});
 
 			//Set basenode to the start of the xml
-			XmlNode No=xmldocument.FirstChild;
-			No = No.NextSibling;
-			XmlNode xmlnode=No;
+			XmlNode xmlnode=xmldocument.FirstChild;
+			xmlnode = xmlnode.NextSibling;
 
 			//For the number of paths needed to created
 			for(int i=0;i<=AttributePathArr.Length-1;i++) 
@@ -240,9 +239,9 @@ namespace MailMergePRO
 				XmlNode positionNode=xmldocument.DocumentElement;
 				
 				// Status Values
-				XmlAttribute xmlStatusasd=xmldocument.CreateAttribute("Status");
-				xmlStatusasd.Value=strStatusValue;
-				positionNode.Attributes.Append(xmlStatusasd);
+				XmlAttribute xmlStatus=xmldocument.CreateAttribute("Status");
+				xmlStatus.Value=strStatusValue;
+				positionNode.Attributes.Append(xmlStatus);
 
 				// Total amount of emails that will be sent.
 				XmlAttribute xmlTotalValue=xmldocument.CreateAttribute("TotalCount");
@@ -296,9 +295,9 @@ namespace MailMergePRO
 				{
 					// A log without status attributes is treated as completed and fixed on disk so
 					// later reads take the normal path.
-					XmlAttribute xmlStatusasd=xmldocument.CreateAttribute("Status");
-					xmlStatusasd.Value="Completed";
-					xmlnode.Attributes.Append(xmlStatusasd);
+					XmlAttribute xmlStatus=xmldocument.CreateAttribute("Status");
+					xmlStatus.Value="Completed";
+					xmlnode.Attributes.Append(xmlStatus);
 
 					// Total amount of emails that will be sent.
 					XmlAttribute xmlTotalValue=xmldocument.CreateAttribute("TotalCount");

@@ -73,10 +73,10 @@ namespace MailMergePRO
 		public static string checkFieldsAgainstDB (bool boolHtmlFormat,string strHeader,string strBody,string strFooter)
 		{
 			string result = "0";
-			string sql = m_strBodyText (boolHtmlFormat,strHeader,strBody,strFooter);
+			string strBodyText = GetBodyText (boolHtmlFormat,strHeader,strBody,strFooter);
 			string fieldsNotSplited = string.Empty;
 			// Look for all fiels names in the format «MyFieldNAme»
-			MatchCollection fields = Regex.Matches(sql,@"«.+?»");
+			MatchCollection fields = Regex.Matches(strBodyText,@"«.+?»");
 			// Add all matches into a comma delimited strng
 			foreach (Match match in fields)
 			{	
@@ -100,16 +100,6 @@ namespace MailMergePRO
 				fieldsNotSplited=fieldsNotSplited.Substring(1,fieldsNotSplited.Length-1);
 			}
 				String fields2 = fieldsNotSplited.Replace("«","").Replace("»","");
-			 
-				char [] strArr = new char [1];
-				strArr[0] = ',';
-                fields2.Split(strArr);
-
-				string strNotSplited=fieldsNotSplited;
-
-				strArr = new char [1];
-				strArr[0] = ',';
-                strNotSplited.Split(strArr);
 
 				string strSQL = string.Empty;
 				// Selecting the fields from one row makes the database reject the query when a
@@ -269,7 +259,7 @@ namespace MailMergePRO
 	
 		// Returns the full email body with header and footer
 
-		public static string m_strBodyText (bool boolHtmlFormat,string strHeader,string strBody,string strFooter)
+		public static string GetBodyText (bool boolHtmlFormat,string strHeader,string strBody,string strFooter)
 
 		{
 			string result = string.Empty;
