@@ -39,7 +39,7 @@ public class ControlUtility
 		{
 			// New column. Sort ascending.
 			sort_order = System.Windows.Forms.SortOrder.Ascending;
-			sortColumn = e.Column;;
+			sortColumn = e.Column;
 		} 
 		else 
 		{
@@ -65,7 +65,7 @@ internal class ListViewItemComparer : System.Collections.IComparer
 		public ListViewItemComparer()
 		{
 			col = 0;
-			order = System.Windows.Forms.SortOrder.Ascending;;
+			order = System.Windows.Forms.SortOrder.Ascending;
 		}
 		public ListViewItemComparer(int column, System.Windows.Forms.SortOrder order)
 		{

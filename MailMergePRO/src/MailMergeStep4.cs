@@ -355,7 +355,6 @@ namespace MailMergePRO
                 sSQLConnString = sSQLConnString.Replace("Provider=SQLOLEDB.1;", "");
 
                 sSQL = "select * from Information_Schema.Columns where Table_Name=@TableName";
-                System.Data.DataTable myTable = new System.Data.DataTable();
 
                 System.Data.SqlClient.SqlDataAdapter dapListFields = new System.Data.SqlClient.SqlDataAdapter(sSQL, sSQLConnString);
                 // Convert.ToString turns a missing selection into an empty string rather than

@@ -328,7 +328,7 @@ namespace MailMergePRO
 					//if there is only 1 attachment path, attach it without  spliting
 					if(txtAttachFilePath.IndexOf(";") ==-1)
 					{
-						Mmessage.Attachments.Add ( new MailAttachment(@txtAttachFilePath));
+						Mmessage.Attachments.Add ( new MailAttachment(txtAttachFilePath));
 					}
 					//spliting the attachment paths seperated by ";" and attach files
 					else
@@ -349,7 +349,7 @@ namespace MailMergePRO
 				SmtpMail.SmtpServer = clsSettings.GetHashValue("MailServer");
 
 				//send the email message
-				SmtpMail.Send(Mmessage); ;
+				SmtpMail.Send(Mmessage);
 				return true ;
 			}
 			catch (Exception ex)
