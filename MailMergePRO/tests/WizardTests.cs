@@ -13,7 +13,7 @@ using Xunit;
 namespace MailMergePRO.Tests
 {
 	/// <summary>
-	/// One test a job, through the program's own forms as WizardHostForm joins them. The program
+	/// The program's tasks, each through its own forms as WizardHostForm joins them. The program
 	/// keeps its files beside the running executable (Application.StartupPath), so each test puts
 	/// the shipped data files there and a timer plays the user in the dialogs the code shows.
 	/// </summary>
