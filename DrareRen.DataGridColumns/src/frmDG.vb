@@ -233,8 +233,7 @@ Public Class frmDG
   Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
     ' CurrentRowIndex is the row's position in the grid's current view, which a click on a
     ' column heading sorts; the caller gets the row's index in Tbl, as StartRow is.
-    Dim w As Integer = Me.Tbl.Rows.IndexOf(Me.Tbl.DefaultView(Me.DataGrid1.CurrentRowIndex).Row)
-    Me.ReturnRow = w
+    Me.ReturnRow = Me.Tbl.Rows.IndexOf(Me.Tbl.DefaultView(Me.DataGrid1.CurrentRowIndex).Row)
     Me.Close()
   End Sub
 
@@ -281,10 +280,8 @@ Public Class frmDG
 
   Private Function StringImage(ByVal ImgStr As String) As System.Drawing.Image
     Dim theCharSet As System.Text.Encoding = Encoding.GetEncoding(Globalization.CultureInfo.CurrentCulture.TextInfo.ANSICodePage)
-    ' This array is replaced by GetBytes on the next line.
-    Dim bytesImage(ImgStr.Length - 1) As Byte
     ' Relies on the ANSI code page that Chr uses turning each Chr value back into the same single byte.
-    bytesImage = theCharSet.GetBytes(ImgStr.ToCharArray)
+    Dim bytesImage() As Byte = theCharSet.GetBytes(ImgStr.ToCharArray)
     ' The stream is left open because Image.FromStream needs it for the life of the image.
     Dim myImage As Image = System.Drawing.Image.FromStream(New System.IO.MemoryStream(bytesImage))
     Return myImage
