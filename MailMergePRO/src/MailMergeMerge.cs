@@ -858,20 +858,20 @@ namespace MailMergePRO
 			p.StartInfo = ps;
 			p.Start();
 
-			long ifs = 0;
-			System.IO.FileInfo strfile = new System.IO.FileInfo(strTempFileName);
+			long lngFileSize = 0;
+			System.IO.FileInfo fileInfo = new System.IO.FileInfo(strTempFileName);
 
-			ifs = strfile.Length;
+			lngFileSize = fileInfo.Length;
 
 			// The size is read from the file written for the preview. Anything over 70000 bytes
 			// only produces a warning.
-			if(ifs > 70000)
+			if(lngFileSize > 70000)
 			{
-				System.Windows.Forms.MessageBox.Show("Your mail body size is quite large (" + ifs.ToString() + " bytes). Please check it out!","Large Email");			
+				System.Windows.Forms.MessageBox.Show("Your mail body size is quite large (" + lngFileSize.ToString() + " bytes). Please check it out!","Large Email");			
 			}
 
 			// Records the size of the latest preview. It is set only when Preview is pressed.
-			clsMailMergeFunctions.slongFileSize = ifs.ToString();			
+			clsMailMergeFunctions.slongFileSize = lngFileSize.ToString();			
 		}
 
 		private void btnCheck_Click(object sender, System.EventArgs e)

@@ -431,7 +431,7 @@ namespace MailMergePRO
                 string strSelectToNoBrackets = strSelectTo.Replace("«", "").Replace("»", "");
                 string[] strSelectToNoBracketsArray = strSelectToNoBrackets.Split(c);
                 string[] strSelectToArray = strSelectTo.Split(c);
-                string strT1 = string.Empty;
+                string strFieldName = string.Empty;
 
                 if (clsMailMergeFunctions.blSQLDB == false)
                 {
@@ -482,10 +482,10 @@ namespace MailMergePRO
                                     {
                                         for (int i = 0; i <= strSelectToArray.Length - 1; i++)
                                         {
-                                            strT1 = strSelectToNoBracketsArray[i];
-                                            // dr[strT1] throws for a token with no matching
+                                            strFieldName = strSelectToNoBracketsArray[i];
+                                            // dr[strFieldName] throws for a token with no matching
                                             // column. The outer catch then stops the run.
-                                            strMergeString = strMergeString.Replace(strSelectToArray[i], dr[strT1].ToString());
+                                            strMergeString = strMergeString.Replace(strSelectToArray[i], dr[strFieldName].ToString());
                                         }
                                     }
                                     if (Send_Email(intCount, lblEmail.Text, strMergeString, strEmailFrom, strEmailSubject, bHTMLFormat, strEmailAttach, strNewFileName, ""))
@@ -577,8 +577,8 @@ namespace MailMergePRO
                                     {
                                         for (int i = 0; i <= strSelectToArray.Length - 1; i++)
                                         {
-                                            strT1 = strSelectToNoBracketsArray[i];
-                                            strMergeString = strMergeString.Replace(strSelectToArray[i], dr[strT1].ToString());
+                                            strFieldName = strSelectToNoBracketsArray[i];
+                                            strMergeString = strMergeString.Replace(strSelectToArray[i], dr[strFieldName].ToString());
                                         }
                                     }
                                     if (Send_Email(intCount, lblEmail.Text, strMergeString, strEmailFrom, strEmailSubject, bHTMLFormat, strEmailAttach, strNewFileName, ""))

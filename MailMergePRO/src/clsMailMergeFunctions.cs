@@ -153,7 +153,7 @@ namespace MailMergePRO
 		{
 			// Get newest
 			DateTime nNewest = DateTime.MinValue;
-			string lasFileName = string.Empty;
+			string lastFileName = string.Empty;
 
 			// Get all filse in search folder
 			foreach(String f in Directory.GetFiles(strAppPath + @"\" + strFolderName,"*.xml"))
@@ -162,10 +162,10 @@ namespace MailMergePRO
 				if(fi.LastWriteTime > nNewest)
 				{
 					nNewest = fi.LastWriteTime;
-					lasFileName = fi.Name;	
+					lastFileName = fi.Name;	
 				}
 			}
-			return strAppPath + @"\" + strFolderName + @"\"  + lasFileName;
+			return strAppPath + @"\" + strFolderName + @"\"  + lastFileName;
 
 		}
 		#endregion
