@@ -858,10 +858,9 @@ namespace MailMergePRO
 			p.StartInfo = ps;
 			p.Start();
 
-			long lngFileSize = 0;
 			System.IO.FileInfo fileInfo = new System.IO.FileInfo(strTempFileName);
 
-			lngFileSize = fileInfo.Length;
+			long lngFileSize = fileInfo.Length;
 
 			// The size is read from the file written for the preview. Anything over 70000 bytes
 			// only produces a warning.
