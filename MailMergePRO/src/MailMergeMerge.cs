@@ -748,8 +748,8 @@ namespace MailMergePRO
 		}
 
 		/// <summary>
-		/// Reads the body either over HTTP or from a local file, using UTF-7 in both cases. A body
-		/// that cannot be read is reported and left empty.
+		/// Reads the body either over HTTP or from a local file, as UTF-8 in both cases, as the sending
+		/// process and the test mail do. A body that cannot be read is reported and left empty.
 		/// </summary>
 		private string GetBody(string spath)
 		{			
@@ -765,11 +765,11 @@ namespace MailMergePRO
 				{
 					System.Net.HttpWebRequest wr = (System.Net.HttpWebRequest)System.Net.WebRequest.Create(spath);
 					System.Net.HttpWebResponse wra = (System.Net.HttpWebResponse)wr.GetResponse();
-					SR = new System.IO.StreamReader(wra.GetResponseStream(),System.Text.Encoding.UTF7);
+					SR = new System.IO.StreamReader(wra.GetResponseStream(),System.Text.Encoding.UTF8);
 				}
 				else
 				{
-					SR = new System.IO.StreamReader(spath,System.Text.Encoding.UTF7);
+					SR = new System.IO.StreamReader(spath,System.Text.Encoding.UTF8);
 				}
 
 				s = SR.ReadToEnd();

@@ -132,16 +132,24 @@ namespace MailMergePRO.Tests
 			Assert.Contains("Nickname", messages[0]);
 			Assert.Equal("Successfull!", messages[1]);
 
-			// The newsletter is read from a folder whose name has parentheses; a missing one is
-			// reported and the dialog still opens.
+			// The newsletter is read as UTF-8 from a folder whose name has parentheses, and its own
+			// field passes the check; a missing one is reported and the dialog still opens.
 			string folder = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "mailmerge (x86)")).FullName;
-			File.WriteAllText(Path.Combine(folder, "news.htm"), "<p>Hi</p>");
+			const string body = "<p>Café «FirstName»</p>";
+			File.WriteAllText(Path.Combine(folder, "news.htm"), body);
 			clsMailMergeFunctions.sMessageBody = "";
 			foreach (string news in new[] { "news.htm", "missing.htm" })
 			{
 				Save("Newsletter", Path.Combine(folder, news));
 				using (MailMergeMerge merge = new MailMergeMerge())
-					Assert.Equal(news == "news.htm" ? "<p>Hi</p>" : "", Ctl<TextBox>(merge, "txtBody").Text);
+				{
+					Assert.Equal(news == "news.htm" ? body : "", Ctl<TextBox>(merge, "txtBody").Text);
+					if (news != "news.htm")
+						continue;
+					merge.Show();
+					Ctl<Button>(merge, "btnCheck").PerformClick();
+					Assert.Equal("Successfull!", messages.Last());
+				}
 			}
 			Assert.StartsWith("The newsletter (" + Path.Combine(folder, "missing.htm") + ") cannot be read.", messages.Last());
 		}
